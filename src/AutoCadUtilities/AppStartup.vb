@@ -2,6 +2,15 @@ Imports Text.Lookup
 
 Namespace AutoCadUtilities
 Friend Class AppStartup
+    Implements Autodesk.AutoCAD.Runtime.IExtensionApplication
+
+    Public Sub Initialize() Implements Autodesk.AutoCAD.Runtime.IExtensionApplication.Initialize
+        Run()
+    End Sub
+
+    Public Sub Terminate() Implements Autodesk.AutoCAD.Runtime.IExtensionApplication.Terminate
+        Reset()
+    End Sub
 
     Public Shared License As FENROTOR_World.License
 

@@ -140,7 +140,7 @@ Partial Module CadHelpers
         ' in case no parameter passed, 
         ' use current drawing as default
         If document Is Nothing Then
-            document = PELREDEX_AutoCAD.Commons1.ThisDocument()
+            document = JTBW_AutoCAD.Commons1.ThisDocument()
         End If
 
         ' then read specific variables if available
@@ -297,7 +297,7 @@ Partial Module CadHelpers
         Else
             ' An unrecognised setting falls back to the drawing's insertion units, which may
             ' themselves be Undefined.
-            Return PELREDEX_AutoCAD.Commons1.ThisDatabase().Insunits
+            Return JTBW_AutoCAD.Commons1.ThisDatabase().Insunits
         End If
     End Function
 

@@ -1,4 +1,4 @@
-Imports PELREDEX_AutoCAD
+Imports JTBW_AutoCAD
 Imports AutoCadUtilities
 Imports Text.Lookup
 Imports Autodesk.AutoCAD.ApplicationServices
