@@ -647,8 +647,11 @@ Public Class frmSpotElv
     End Sub
 
     Private Sub DataGridView_UpdateValueDefault(ByVal RowIndex As Integer, ByVal newUnits As UnitsValue, Optional ByVal ChangeValue As Boolean = False)
-        Dim NewCell As New DataGridViewComboBoxCell
         Dim myRow As DataGridViewRow = SpreadSheet.Rows(RowIndex)
+        ' The row's own units cell is refilled rather than replaced: under Mono, assigning a cell to
+        ' the row inserts it and shifts the cells after it one column on.
+        Dim NewCell As DataGridViewComboBoxCell = myRow.Cells(StringTable.GetString137())
+        NewCell.Items.Clear()
         NewCell.Items.Add(StringTable.GetString178())
         NewCell.Items.Add(StringTable.GetString35())
         NewCell.Items.Add(StringTable.GetString36())
@@ -677,8 +680,6 @@ Public Class frmSpotElv
         Catch ex As Exception
             NewCell.Value = StringTable.GetString49()
         End Try
-        'Replace Cell
-        myRow.Cells(StringTable.GetString137()) = NewCell
     End Sub
 
     Private Sub Undo()
