@@ -122,4 +122,162 @@ Public Class EditTests
             AppStartup.License = saved
         End Try
     End Sub
+    <Fact>
+    Public Sub OkIsRefusedWithoutALicenceAndCancelWritesNothing()
+        ThreeMarkers()
+        Edit(Sub(d)
+                 Assert.True(d.cmdAct.Visible)
+                 d.cmdAct.PerformClick()
+                 Assert.True(d.cmdAct.Visible)
+                 SelectRows(d, "1")
+                 Drive.AnswerInputBox(d, "100")
+                 d.RenumButton.PerformClick()
+                 d.OkButton.PerformClick()
+                 Assert.True(d.Visible)
+                 Assert.False(d.OKClick)
+                 d.CancelButton.PerformClick()
+             End Sub)
+        Assert.Equal({"1", "2", "3"}, Markers().Select(Function(m) Drive.Att(m, "NUMBER").TextString).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub FiltersShowRowsByNumberListGroupAndColour()
+        ThreeMarkers()
+        Edit(Sub(d)
+                 Row(d, "2").Cells("Number").Value = "4"
+                 Row(d, "3").Cells("Number").Value = "25"
+                 Row(d, "1").Cells("Group").Value = "North"
+                 Row(d, "4").Cells("Group").Value = "south"
+                 Row(d, "25").Cells("Color").Value = "5"
+                 Dim visible = Function(filter As TextBox, text As String) As String()
+                                   d.FilterNumber.Text = "" : d.FilterGroup.Text = "" : d.txFilterColor.Text = ""
+                                   filter.Text = text
+                                   d.ValidateChildren()
+                                   Return d.SpreadSheet.Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Visible).Select(Function(r) CStr(r.Cells("Number").Value)).OrderBy(Function(n) CInt(n)).ToArray()
+                               End Function
+                 Assert.Equal({"1", "4"}, visible(d.FilterNumber, "1, 3-5"))
+                 Assert.Equal({"25"}, visible(d.FilterNumber, "2*"))
+                 Assert.Equal({"1", "4", "25"}, visible(d.FilterNumber, "7,"))
+                 Assert.Equal({"4"}, visible(d.FilterGroup, "S*"))
+                 Assert.Equal({"1", "4"}, visible(d.FilterGroup, "north,south"))
+                 Assert.Equal({"25"}, visible(d.txFilterColor, "5"))
+                 Assert.Equal({"1", "4"}, visible(d.txFilterColor, "256"))
+                 Assert.Equal("1", d.lbHidden.Text)
+                 Assert.Equal("3", d.lbTotal.Text)
+                 d.CancelButton.PerformClick()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CellEditsColourTextsCopyDownDeleteAndUndo()
+        ThreeMarkers()
+        Dim saved = AppStartup.License
+        AppStartup.License = New TestLicense()
+        Try
+            Edit(Sub(d)
+                     Type(d, Row(d, "1").Cells("Color"), "bylayer")
+                     Assert.Equal("ByLayer", Row(d, "1").Cells("Color").Value)
+                     Type(d, Row(d, "2").Cells("Color"), "bb")
+                     Assert.Equal("ByBlock", Row(d, "2").Cells("Color").Value)
+                     Type(d, Row(d, "3").Cells("Color"), "300")
+                     Assert.Equal("43", Row(d, "3").Cells("Color").Value)
+                     Type(d, Row(d, "3").Cells("Elevation"), "12.75cm")
+                     Assert.Equal(12.75, Row(d, "3").Cells("Elevation").Tag)
+                     d.SpreadSheet.CurrentCell = Row(d, "2").Cells("Color")
+                     Drive.OnDialog(Of Autodesk.AutoCAD.Windows.ColorDialog)(Sub(c)
+                                                                                 c.IndexInput.Value = 5
+                                                                                 c.OkButton.PerformClick()
+                                                                             End Sub, d)
+                     d.mnuSelectColor.PerformClick()
+                     Assert.Equal("5", Row(d, "2").Cells("Color").Value)
+                     d.SpreadSheet.ClearSelection()
+                     Row(d, "1").Cells("Y").Selected = True
+                     Row(d, "2").Cells("Y").Selected = True
+                     Press(d, Keys.Control Or Keys.D)
+                     Assert.Equal(CDbl(Row(d, "1").Cells("Y").Tag), CDbl(Row(d, "2").Cells("Y").Tag))
+                     d.SpreadSheet.ClearSelection()
+                     Row(d, "1").Cells("Group").Value = "North"
+                     Row(d, "1").Cells("Group").Selected = True
+                     Press(d, Keys.Delete)
+                     Assert.Equal("", Row(d, "1").Cells("Group").Value)
+                     SelectRows(d, "2")
+                     Press(d, Keys.Delete)
+                     Assert.False(Row(d, "2").Visible)
+                     Assert.Equal("1", d.lbDeleted.Text)
+                     d.mnuUndo.PerformClick()
+                     Assert.True(Row(d, "2").Visible)
+                     Assert.Equal("0", d.lbDeleted.Text)
+                     SelectRows(d, "3")
+                     Press(d, Keys.Delete)
+                     d.OkButton.PerformClick()
+                 End Sub)
+        Finally
+            AppStartup.License = saved
+        End Try
+        Dim found = Markers()
+        Assert.Equal({256, 5}, found.Select(Function(m) m.ColorIndex).ToArray())
+        Assert.Equal(found(0).Position.Y, found(1).Position.Y, 6)
+    End Sub
+
+    <Fact>
+    Public Sub UnitsPrecisionAndDisplayAreWrittenOnOk()
+        ThreeMarkers()
+        Dim saved = AppStartup.License
+        AppStartup.License = New TestLicense()
+        Try
+            Edit(Sub(d)
+                     SelectRows(d, "1")
+                     d.cbUnits.SelectedItem = "centimeters (cm)"
+                     Assert.Equal("10235.00", Row(d, "1").Cells("Elevation").Value)
+                     Assert.Equal("cm", Row(d, "1").Cells("Units").Value)
+                     d.cbPrecision.SelectedItem = "0.000"
+                     Assert.Equal("98.500", Row(d, "2").Cells("Elevation").Value)
+                     d.cbDisplay.SelectedIndex = 1
+                     d.chShowUnits.CheckState = CheckState.Unchecked
+                     d.OkButton.PerformClick()
+                 End Sub)
+        Finally
+            AppStartup.License = saved
+        End Try
+        Dim found = Markers()
+        Assert.Equal({"10235.000", "98.500", "12.500"}, found.Select(Function(m) Drive.Att(m, "ELEVATION").TextString).ToArray())
+        Assert.All(found, Sub(m) Assert.True(Drive.Att(m, "ELEVATION").Invisible))
+        Assert.All(found, Sub(m) Assert.False(Drive.Att(m, "NUMBER").Invisible))
+        Assert.False(My.MySettings.Default.ShowUnits)
+    End Sub
+
+    <Fact>
+    Public Sub CopyPasteAndZoom()
+        ThreeMarkers()
+        Dim saved = AppStartup.License
+        AppStartup.License = New TestLicense()
+        Dim reported = False
+        Try
+            Dim output = Edit(Sub(d)
+                                  SelectRows(d, "1")
+                                  d.mnuZoom.PerformClick()
+                                  d.mnuCopy.PerformClick()
+                                  Dim lines = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None)
+                                  Assert.Equal("Number" & vbTab & "Elevation" & vbTab & "Units" & vbTab & "X" & vbTab & "Y" & vbTab & "Group" & vbTab & "Color" & vbTab & "Scale", lines(0))
+                                  Assert.Contains("1" & vbTab & "102.35" & vbTab & "m" & vbTab & "10.00" & vbTab & "10.00" & vbTab & vbTab & "ByLayer" & vbTab & "0.50", lines)
+                                  Clipboard.SetText("7" & vbTab & "1.5" & vbTab & "cm" & vbTab & "40" & vbTab & "50" & vbTab & "New" & vbTab & "3" & vbTab & "1" & vbCrLf & "no number here")
+                                  Drive.OnDialog(Of Form)(Sub(box)
+                                                              reported = True
+                                                              box.Close()
+                                                          End Sub, d)
+                                  d.mnuPaste.PerformClick()
+                                  Assert.Equal("1", d.lbNew.Text)
+                                  d.OkButton.PerformClick()
+                              End Sub)
+            Assert.Contains("Zoom window: (3,3) - (17,17)", output)
+            Assert.Contains(vbLf & "1 new spot elevations created.", output)
+        Finally
+            AppStartup.License = saved
+        End Try
+        Assert.True(reported, "the line that could not be pasted is reported")
+        Dim pasted = Markers().Last()
+        Assert.Equal({40.0, 50.0}, {pasted.Position.X, pasted.Position.Y})
+        Assert.Equal({"7", "1.50cm", "New"}, {"NUMBER", "ELEVATION", "GROUP"}.Select(Function(t) Drive.Att(pasted, t).TextString).ToArray())
+        Assert.Equal(3, pasted.ColorIndex)
+    End Sub
 End Class

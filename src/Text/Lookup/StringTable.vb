@@ -123,7 +123,7 @@ Namespace Text.Lookup
         End Function
 
         Friend Shared Function GetString62() As String
-            Return "Colour indexes, ByLayer or ByBlock to show, separated by commas"
+            Return "Colour indexes to show (256 ByLayer, 0 ByBlock), separated by commas"
         End Function
 
         Friend Shared Function GetString63() As String
