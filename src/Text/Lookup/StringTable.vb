@@ -395,7 +395,7 @@ Namespace Text.Lookup
         End Function
 
         Friend Shared Function GetString130() As String
-            Return "Number: 1,3-5,2*" & vbCrLf & "Group: wildcards, any case" & vbCrLf & "Color: index, ByLayer, ByBlock" & vbCrLf & "Enter applies a filter."
+            Return "Number: 1,3-5,2*" & vbCrLf & "Group: wildcards, any case" & vbCrLf & "Color: index (256 ByLayer, 0 ByBlock)" & vbCrLf & "Enter applies a filter."
         End Function
 
         Friend Shared Function GetString131() As String
