@@ -12,6 +12,33 @@ Public Class LoadTests
         Next
         Assert.Contains("SPINSERT, SPCONVERT, SPEDITPROPS, SPSETTINGS", Drive.LoadOutput)
     End Sub
+
+    ''' <summary>Starts the host program as a user does, with its own home folder, and types the lines.</summary>
+    Private Shared Function Session(home As String, drawing As String, ParamArray lines As String()) As String
+        Dim start As New Diagnostics.ProcessStartInfo("mono", """" & IO.Path.Combine(Drive.BinFolder, "acad.exe") & """ """ & drawing & """") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
+        start.EnvironmentVariables("HOME") = home
+        start.EnvironmentVariables.Remove("XDG_DATA_HOME")
+        Using host = Diagnostics.Process.Start(start)
+            host.StandardInput.Write(String.Join(vbLf, lines) & vbLf)
+            host.StandardInput.Close()
+            Dim output = host.StandardOutput.ReadToEnd()
+            host.WaitForExit()
+            Return output
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub SettingsSavedInOneSessionServeTheNext()
+        Dim home = IO.Path.Combine(IO.Path.GetTempPath(), "spot-home-" & Guid.NewGuid().ToString("N"))
+        Dim drawing = IO.Path.Combine(home, "marks.dxf")
+        IO.Directory.CreateDirectory(home)
+        IO.File.WriteAllText(drawing, String.Join(vbLf, "0", "SECTION", "2", "ENTITIES") & vbLf & Drive.DxfMark(0, 0, "5") & "0" & vbLf & "ENDSEC" & vbLf & "0" & vbLf & "EOF" & vbLf)
+        Dim load = "NETLOAD " & IO.Path.Combine(Drive.BinFolder, "App.dll")
+        Session(home, drawing, load, "SPINSERT", "")
+        Assert.Contains("1 spot elevations converted.", Session(home, drawing, load, "SPCONVERT", "ALL", ""))
+        IO.Directory.Delete(home, True)
+    End Sub
 End Class
 
 Public Class InsertTests
