@@ -64,6 +64,17 @@ Public Class EditTests
         Return output
     End Function
 
+    ''' <summary>Edit, begun behind the licence check with a licence of the test's own.</summary>
+    Private Shared Function EditLicensed(action As Action(Of frmSpotElv)) As String
+        Dim saved = AppStartup.License
+        AppStartup.License = New TestLicense()
+        Try
+            Return Edit(action)
+        Finally
+            AppStartup.License = saved
+        End Try
+    End Function
+
     ''' <summary>The row of this number.</summary>
     Private Shared Function Row(dialog As frmSpotElv, number As String) As DataGridViewRow
         Return dialog.SpreadSheet.Rows.Cast(Of DataGridViewRow)().Single(Function(r) Convert.ToString(r.Cells("Number").Value) = number)
@@ -93,35 +104,30 @@ Public Class EditTests
     <Fact>
     Public Sub SpeditpropsWritesTheDialogsChangesBackBehindTheLicenceCheck()
         ThreeMarkers()
-        Dim saved = AppStartup.License
-        AppStartup.License = New TestLicense()
-        Try
-            Dim output = Edit(Sub(d)
-                                  Dim numbers = Column(d, "Number").Select(Function(n) CInt(n)).ToArray()
-                                  Assert.True(numbers.SequenceEqual({1, 2, 3}) OrElse numbers.SequenceEqual({3, 2, 1}), "sorted by number")
-                                  Assert.Equal("102.35", Row(d, "1").Cells("Elevation").Value)
-                                  Assert.Equal("98.50", Row(d, "2").Cells("Elevation").Value)
-                                  Assert.Equal({"m", "cm"}, {Row(d, "1").Cells("Units").Value, Row(d, "3").Cells("Units").Value})
-                                  Assert.Equal("30.00", Row(d, "3").Cells("X").Value)
-                                  Assert.False(d.cmdAct.Visible)
-                                  SelectRows(d, "1")
-                                  Drive.AnswerInputBox(d, "100")
-                                  d.RenumButton.PerformClick()
-                                  SelectRows(d, "100", "2")
-                                  Drive.AnswerInputBox(d, "-0.5")
-                                  d.AdjustDatumButton.PerformClick()
-                                  Row(d, "3").Cells("Group").Value = "North"
-                                  d.OkButton.PerformClick()
-                              End Sub)
-            Dim found = Markers()
-            Assert.Equal({"100", "2", "3"}, found.Select(Function(m) Drive.Att(m, "NUMBER").TextString).ToArray())
-            Assert.Equal({"101.85m", "98.00m", "12.50cm"}, found.Select(Function(m) Drive.Att(m, "ELEVATION").TextString).ToArray())
-            Assert.Equal("North", Drive.Att(found(2), "GROUP").TextString)
-            Assert.Equal(3, Application.DocumentManager.MdiActiveDocument.Editor.SelectImplied().Value.Count)
-        Finally
-            AppStartup.License = saved
-        End Try
+        EditLicensed(Sub(d)
+            Dim numbers = Column(d, "Number").Select(Function(n) CInt(n)).ToArray()
+            Assert.True(numbers.SequenceEqual({1, 2, 3}) OrElse numbers.SequenceEqual({3, 2, 1}), "sorted by number")
+            Assert.Equal("102.35", Row(d, "1").Cells("Elevation").Value)
+            Assert.Equal("98.50", Row(d, "2").Cells("Elevation").Value)
+            Assert.Equal({"m", "cm"}, {Row(d, "1").Cells("Units").Value, Row(d, "3").Cells("Units").Value})
+            Assert.Equal("30.00", Row(d, "3").Cells("X").Value)
+            Assert.False(d.cmdAct.Visible)
+            SelectRows(d, "1")
+            Drive.AnswerInputBox(d, "100")
+            d.RenumButton.PerformClick()
+            SelectRows(d, "100", "2")
+            Drive.AnswerInputBox(d, "-0.5")
+            d.AdjustDatumButton.PerformClick()
+            Row(d, "3").Cells("Group").Value = "North"
+            d.OkButton.PerformClick()
+        End Sub)
+        Dim found = Markers()
+        Assert.Equal({"100", "2", "3"}, found.Select(Function(m) Drive.Att(m, "NUMBER").TextString).ToArray())
+        Assert.Equal({"101.85m", "98.00m", "12.50cm"}, found.Select(Function(m) Drive.Att(m, "ELEVATION").TextString).ToArray())
+        Assert.Equal("North", Drive.Att(found(2), "GROUP").TextString)
+        Assert.Equal(3, Application.DocumentManager.MdiActiveDocument.Editor.SelectImplied().Value.Count)
     End Sub
+
     <Fact>
     Public Sub OkIsRefusedWithoutALicenceAndCancelWritesNothing()
         ThreeMarkers()
@@ -171,49 +177,43 @@ Public Class EditTests
     <Fact>
     Public Sub CellEditsColourTextsCopyDownDeleteAndUndo()
         ThreeMarkers()
-        Dim saved = AppStartup.License
-        AppStartup.License = New TestLicense()
-        Try
-            Edit(Sub(d)
-                     Type(d, Row(d, "1").Cells("Color"), "bylayer")
-                     Assert.Equal("ByLayer", Row(d, "1").Cells("Color").Value)
-                     Type(d, Row(d, "2").Cells("Color"), "bb")
-                     Assert.Equal("ByBlock", Row(d, "2").Cells("Color").Value)
-                     Type(d, Row(d, "3").Cells("Color"), "300")
-                     Assert.Equal("43", Row(d, "3").Cells("Color").Value)
-                     Type(d, Row(d, "3").Cells("Elevation"), "12.75cm")
-                     Assert.Equal(12.75, Row(d, "3").Cells("Elevation").Tag)
-                     d.SpreadSheet.CurrentCell = Row(d, "2").Cells("Color")
-                     Drive.OnDialog(Of Autodesk.AutoCAD.Windows.ColorDialog)(Sub(c)
-                                                                                 c.IndexInput.Value = 5
-                                                                                 c.OkButton.PerformClick()
-                                                                             End Sub, d)
-                     d.mnuSelectColor.PerformClick()
-                     Assert.Equal("5", Row(d, "2").Cells("Color").Value)
-                     d.SpreadSheet.ClearSelection()
-                     Row(d, "1").Cells("Y").Selected = True
-                     Row(d, "2").Cells("Y").Selected = True
-                     Press(d, Keys.Control Or Keys.D)
-                     Assert.Equal(CDbl(Row(d, "1").Cells("Y").Tag), CDbl(Row(d, "2").Cells("Y").Tag))
-                     d.SpreadSheet.ClearSelection()
-                     Row(d, "1").Cells("Group").Value = "North"
-                     Row(d, "1").Cells("Group").Selected = True
-                     Press(d, Keys.Delete)
-                     Assert.Equal("", Row(d, "1").Cells("Group").Value)
-                     SelectRows(d, "2")
-                     Press(d, Keys.Delete)
-                     Assert.False(Row(d, "2").Visible)
-                     Assert.Equal("1", d.lbDeleted.Text)
-                     d.mnuUndo.PerformClick()
-                     Assert.True(Row(d, "2").Visible)
-                     Assert.Equal("0", d.lbDeleted.Text)
-                     SelectRows(d, "3")
-                     Press(d, Keys.Delete)
-                     d.OkButton.PerformClick()
-                 End Sub)
-        Finally
-            AppStartup.License = saved
-        End Try
+        EditLicensed(Sub(d)
+            Type(d, Row(d, "1").Cells("Color"), "bylayer")
+            Assert.Equal("ByLayer", Row(d, "1").Cells("Color").Value)
+            Type(d, Row(d, "2").Cells("Color"), "bb")
+            Assert.Equal("ByBlock", Row(d, "2").Cells("Color").Value)
+            Type(d, Row(d, "3").Cells("Color"), "300")
+            Assert.Equal("43", Row(d, "3").Cells("Color").Value)
+            Type(d, Row(d, "3").Cells("Elevation"), "12.75cm")
+            Assert.Equal(12.75, Row(d, "3").Cells("Elevation").Tag)
+            d.SpreadSheet.CurrentCell = Row(d, "2").Cells("Color")
+            Drive.OnDialog(Of Autodesk.AutoCAD.Windows.ColorDialog)(Sub(c)
+                                                                        c.IndexInput.Value = 5
+                                                                        c.OkButton.PerformClick()
+                                                                    End Sub, d)
+            d.mnuSelectColor.PerformClick()
+            Assert.Equal("5", Row(d, "2").Cells("Color").Value)
+            d.SpreadSheet.ClearSelection()
+            Row(d, "1").Cells("Y").Selected = True
+            Row(d, "2").Cells("Y").Selected = True
+            Press(d, Keys.Control Or Keys.D)
+            Assert.Equal(CDbl(Row(d, "1").Cells("Y").Tag), CDbl(Row(d, "2").Cells("Y").Tag))
+            d.SpreadSheet.ClearSelection()
+            Row(d, "1").Cells("Group").Value = "North"
+            Row(d, "1").Cells("Group").Selected = True
+            Press(d, Keys.Delete)
+            Assert.Equal("", Row(d, "1").Cells("Group").Value)
+            SelectRows(d, "2")
+            Press(d, Keys.Delete)
+            Assert.False(Row(d, "2").Visible)
+            Assert.Equal("1", d.lbDeleted.Text)
+            d.mnuUndo.PerformClick()
+            Assert.True(Row(d, "2").Visible)
+            Assert.Equal("0", d.lbDeleted.Text)
+            SelectRows(d, "3")
+            Press(d, Keys.Delete)
+            d.OkButton.PerformClick()
+        End Sub)
         Dim found = Markers()
         Assert.Equal({256, 5}, found.Select(Function(m) m.ColorIndex).ToArray())
         Assert.Equal(found(0).Position.Y, found(1).Position.Y, 6)
@@ -222,23 +222,17 @@ Public Class EditTests
     <Fact>
     Public Sub UnitsPrecisionAndDisplayAreWrittenOnOk()
         ThreeMarkers()
-        Dim saved = AppStartup.License
-        AppStartup.License = New TestLicense()
-        Try
-            Edit(Sub(d)
-                     SelectRows(d, "1")
-                     d.cbUnits.SelectedItem = "centimeters (cm)"
-                     Assert.Equal("10235.00", Row(d, "1").Cells("Elevation").Value)
-                     Assert.Equal("cm", Row(d, "1").Cells("Units").Value)
-                     d.cbPrecision.SelectedItem = "0.000"
-                     Assert.Equal("98.500", Row(d, "2").Cells("Elevation").Value)
-                     d.cbDisplay.SelectedIndex = 1
-                     d.chShowUnits.CheckState = CheckState.Unchecked
-                     d.OkButton.PerformClick()
-                 End Sub)
-        Finally
-            AppStartup.License = saved
-        End Try
+        EditLicensed(Sub(d)
+            SelectRows(d, "1")
+            d.cbUnits.SelectedItem = "centimeters (cm)"
+            Assert.Equal("10235.00", Row(d, "1").Cells("Elevation").Value)
+            Assert.Equal("cm", Row(d, "1").Cells("Units").Value)
+            d.cbPrecision.SelectedItem = "0.000"
+            Assert.Equal("98.500", Row(d, "2").Cells("Elevation").Value)
+            d.cbDisplay.SelectedIndex = 1
+            d.chShowUnits.CheckState = CheckState.Unchecked
+            d.OkButton.PerformClick()
+        End Sub)
         Dim found = Markers()
         Assert.Equal({"10235.000", "98.500", "12.500"}, found.Select(Function(m) Drive.Att(m, "ELEVATION").TextString).ToArray())
         Assert.All(found, Sub(m) Assert.True(Drive.Att(m, "ELEVATION").Invisible))
@@ -249,31 +243,25 @@ Public Class EditTests
     <Fact>
     Public Sub CopyPasteAndZoom()
         ThreeMarkers()
-        Dim saved = AppStartup.License
-        AppStartup.License = New TestLicense()
         Dim reported = False
-        Try
-            Dim output = Edit(Sub(d)
-                                  SelectRows(d, "1")
-                                  d.mnuZoom.PerformClick()
-                                  d.mnuCopy.PerformClick()
-                                  Dim lines = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None)
-                                  Assert.Equal("Number" & vbTab & "Elevation" & vbTab & "Units" & vbTab & "X" & vbTab & "Y" & vbTab & "Group" & vbTab & "Color" & vbTab & "Scale", lines(0))
-                                  Assert.Contains("1" & vbTab & "102.35" & vbTab & "m" & vbTab & "10.00" & vbTab & "10.00" & vbTab & vbTab & "ByLayer" & vbTab & "0.50", lines)
-                                  Clipboard.SetText("7" & vbTab & "1.5" & vbTab & "cm" & vbTab & "40" & vbTab & "50" & vbTab & "New" & vbTab & "3" & vbTab & "1" & vbCrLf & "no number here")
-                                  Drive.OnDialog(Of Form)(Sub(box)
-                                                              reported = True
-                                                              box.Close()
-                                                          End Sub, d)
-                                  d.mnuPaste.PerformClick()
-                                  Assert.Equal("1", d.lbNew.Text)
-                                  d.OkButton.PerformClick()
-                              End Sub)
-            Assert.Contains("Zoom window: (3,3) - (17,17)", output)
-            Assert.Contains(vbLf & "1 new spot elevations created.", output)
-        Finally
-            AppStartup.License = saved
-        End Try
+        Dim output = EditLicensed(Sub(d)
+            SelectRows(d, "1")
+            d.mnuZoom.PerformClick()
+            d.mnuCopy.PerformClick()
+            Dim lines = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None)
+            Assert.Equal("Number" & vbTab & "Elevation" & vbTab & "Units" & vbTab & "X" & vbTab & "Y" & vbTab & "Group" & vbTab & "Color" & vbTab & "Scale", lines(0))
+            Assert.Contains("1" & vbTab & "102.35" & vbTab & "m" & vbTab & "10.00" & vbTab & "10.00" & vbTab & vbTab & "ByLayer" & vbTab & "0.50", lines)
+            Clipboard.SetText("7" & vbTab & "1.5" & vbTab & "cm" & vbTab & "40" & vbTab & "50" & vbTab & "New" & vbTab & "3" & vbTab & "1" & vbCrLf & "no number here")
+            Drive.OnDialog(Of Form)(Sub(box)
+                                        reported = True
+                                        box.Close()
+                                    End Sub, d)
+            d.mnuPaste.PerformClick()
+            Assert.Equal("1", d.lbNew.Text)
+            d.OkButton.PerformClick()
+        End Sub)
+        Assert.Contains("Zoom window: (3,3) - (17,17)", output)
+        Assert.Contains(vbLf & "1 new spot elevations created.", output)
         Assert.True(reported, "the line that could not be pasted is reported")
         Dim pasted = Markers().Last()
         Assert.Equal({40.0, 50.0}, {pasted.Position.X, pasted.Position.Y})

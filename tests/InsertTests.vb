@@ -151,7 +151,7 @@ Public Class InsertTests
                                          My.MySettings.Default.DefaultUnit = "changed"
                                          dialog.CancelButton.PerformClick()
                                      End Sub)
-        Dim output = Drive.Run("SPINSERT", "0,0", "S", "1,1", "5")
+        Drive.Run("SPINSERT", "0,0", "S", "1,1", "5")
         Assert.Empty(Drive.Entities(Of BlockReference)())
         My.MySettings.Default.Reload()
         Assert.NotEqual("changed", My.MySettings.Default.DefaultUnit)
