@@ -2,7 +2,6 @@
 ' My.Settings: the plug-in's user-scope settings, in the usual generated form.
 '------------------------------------------------------------------------------
 
-
 Namespace My
 
     <Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),

@@ -15,9 +15,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Enum DxfCode
         [Operator] = -4
         Start = 0
-        ExtendedDataAsciiString = 1000
         ExtendedDataRegAppName = 1001
-        ExtendedDataInteger16 = 1070
         BlockName = 2
         LayerName = 8
     End Enum
@@ -26,7 +24,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Undefined = 0
         Inches = 1
         Feet = 2
-        Miles = 3
         Millimeters = 4
         Centimeters = 5
         Meters = 6
@@ -52,7 +49,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Select Case units
                 Case UnitsValue.Inches : Return 0.0254
                 Case UnitsValue.Feet : Return 0.3048
-                Case UnitsValue.Miles : Return 1609.344
                 Case UnitsValue.Millimeters : Return 0.001
                 Case UnitsValue.Centimeters : Return 0.01
                 Case UnitsValue.Decimeters : Return 0.1
@@ -93,12 +89,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property Handle As Handle
-            Get
-                Return Target.Handle
-            End Get
-        End Property
-
         Public ReadOnly Property Database As Database
             Get
                 Return Target?.Database
@@ -128,10 +118,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Overrides Function GetHashCode() As Integer
             Return If(Target Is Nothing, 0, Target.GetHashCode())
         End Function
-
-        Public Overrides Function ToString() As String
-            Return If(IsNull, "(0)", "(" & Handle.ToString() & ")")
-        End Function
     End Structure
 
     Public Structure TypedValue
@@ -145,7 +131,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Structure
 
     Public Class ResultBuffer
-        Implements IEnumerable(Of TypedValue), IDisposable
         Private ReadOnly values As New List(Of TypedValue)
 
         Public Sub New(ParamArray values As TypedValue())
@@ -160,20 +145,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return values.ToArray()
         End Function
 
-        Public Function GetEnumerator() As IEnumerator(Of TypedValue) Implements IEnumerable(Of TypedValue).GetEnumerator
-            Return values.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As Collections.IEnumerator Implements Collections.IEnumerable.GetEnumerator
-            Return values.GetEnumerator()
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     Public MustInherit Class DBObject
-        Implements IDisposable
         Private handleValue As Long
         Private xd As TypedValue() = {}
 
@@ -246,14 +220,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End While
         End Sub
 
-        Friend Overridable Function CloneFor(db As Database) As DBObject
+        ''' <summary>A copy of the object that belongs to no database yet.</summary>
+        Friend Function CopyOutside() As DBObject
             Dim copy = Snapshot()
             copy._Database = Nothing
             Return copy
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     Public Class Entity
@@ -319,14 +291,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits Entity
         Public Property StartPoint As Point3d
         Public Property EndPoint As Point3d
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(startPoint As Point3d, endPoint As Point3d)
-            Me.StartPoint = startPoint
-            Me.EndPoint = endPoint
-        End Sub
 
         Public ReadOnly Property Length As Double
             Get
@@ -428,12 +392,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Sub New(owner As BlockReference)
             Me.owner = owner
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return ids.Count
-            End Get
-        End Property
 
         Public Function AppendAttribute(attribute As AttributeReference) As ObjectId
             attribute.AddTo(owner.Database, owner)
@@ -623,7 +581,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End If
             record.Entities.Clear()
             For Each entity In dataBase.ModelSpace.Entities.Where(Function(e) Not e.IsErased)
-                record.AppendEntity(DirectCast(entity.CloneFor(Me), Entity))
+                record.AppendEntity(DirectCast(entity.CopyOutside(), Entity))
             Next
             Return record.ObjectId
         End Function
@@ -661,10 +619,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Function GetObject(id As ObjectId, mode As OpenMode) As DBObject
             Return GetObject(id, mode, False, False)
-        End Function
-
-        Public Function GetObject(id As ObjectId, mode As OpenMode, openErased As Boolean) As DBObject
-            Return GetObject(id, mode, openErased, False)
         End Function
 
         Public Function GetObject(id As ObjectId, mode As OpenMode, openErased As Boolean, forceOpenOnLockedLayer As Boolean) As DBObject

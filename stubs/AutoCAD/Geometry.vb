@@ -52,12 +52,6 @@ Namespace Autodesk.AutoCAD.Geometry
             Me.X = x : Me.Y = y : Me.Z = z
         End Sub
 
-        Public Shared ReadOnly Property XAxis As Vector3d
-            Get
-                Return New Vector3d(1, 0, 0)
-            End Get
-        End Property
-
         Public Shared ReadOnly Property ZAxis As Vector3d
             Get
                 Return New Vector3d(0, 0, 1)
