@@ -6,10 +6,6 @@ Imports AutoCadUtilities
 Public Class TestLicense
     Inherits FENROTOR_World.License
 
-    Public Sub New()
-        MyBase.New(New FENROTOR_World.LicenseOptions())
-    End Sub
-
     Public Overrides Function CheckLicenseOrTrial(showDialog As Boolean, days As Integer, quiet As Boolean) As String
         Return AppStartup.GetStatusText()
     End Function

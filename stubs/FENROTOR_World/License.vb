@@ -21,14 +21,11 @@ Public Class License
 
     Public Const Refused As String = "Not licensed: the licence server cannot be reached."
 
-    Public ReadOnly Property Options As LicenseOptions
-
-    Protected Sub New(options As LicenseOptions)
-        Me.Options = options
+    Protected Sub New()
     End Sub
 
     Public Shared Function NewLicense(options As LicenseOptions, key As String) As License
-        Return New License(options)
+        Return New License()
     End Function
 
     Public Overridable Function CheckLicenseOrTrial(showDialog As Boolean, days As Integer, quiet As Boolean) As String
