@@ -32,7 +32,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public Function Open(fileName As String) As Document
             Dim db As New Database(True, False)
             If Not String.IsNullOrEmpty(fileName) Then db.DxfIn(fileName, Nothing)
-            MdiActiveDocument = New Document(db, fileName)
+            MdiActiveDocument = New Document(db)
             Return MdiActiveDocument
         End Function
     End Class
@@ -40,11 +40,9 @@ Namespace Autodesk.AutoCAD.ApplicationServices
     Public Class Document
         Public ReadOnly Property Database As Database
         Public ReadOnly Property Editor As Editor
-        Public ReadOnly Property Name As String
 
-        Friend Sub New(db As Database, name As String)
+        Friend Sub New(db As Database)
             Database = db
-            Me.Name = name
             Editor = New Editor(Me)
         End Sub
     End Class

@@ -234,13 +234,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Color As Color = Color.FromColorIndex(ColorMethod.ByAci, 256)
         Public Property Visible As Boolean = True
 
-        Public Property ColorIndex As Integer
+        Public ReadOnly Property ColorIndex As Integer
             Get
                 Return Color.ColorIndex
             End Get
-            Set(value As Integer)
-                Color = Color.FromColorIndex(ColorMethod.ByAci, CShort(value))
-            End Set
         End Property
 
         Public ReadOnly Property LayerId As ObjectId

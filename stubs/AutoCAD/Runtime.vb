@@ -12,14 +12,10 @@ Namespace Autodesk.AutoCAD.Runtime
     <AttributeUsage(AttributeTargets.Method)>
     Public NotInheritable Class CommandMethodAttribute
         Inherits Attribute
-        Public ReadOnly Property GroupName As String
         Public ReadOnly Property GlobalName As String
-        Public ReadOnly Property Flags As CommandFlags
 
         Public Sub New(groupName As String, globalName As String, flags As CommandFlags)
-            Me.GroupName = groupName
             Me.GlobalName = globalName
-            Me.Flags = flags
         End Sub
     End Class
 
