@@ -171,7 +171,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If _Database Is Nothing Then
                 _Database = db
                 handleValue = db.NextHandle()
-                db.Objects.Add(Me)
                 db.TransactionManager.TopTransaction?.Created.Add(Me)
             End If
             If owner IsNot Nothing Then _OwnerId = owner.ObjectId
@@ -518,7 +517,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Class Database
         Implements IDisposable
-        Friend ReadOnly Objects As New List(Of DBObject)
         Private lastHandle As Long = &H1F
         Private ReadOnly blocks As New BlockTable()
         Private ReadOnly layers As New Dictionary(Of String, LayerTableRecord)(StringComparer.OrdinalIgnoreCase)
@@ -657,7 +655,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 pair.Key.Restore(pair.Value)
             Next
             For Each obj In Created
-                obj.Database.Objects.Remove(obj)
                 If TypeOf obj Is Entity AndAlso Not obj.OwnerId.IsNull AndAlso TypeOf obj.OwnerId.Target Is BlockTableRecord Then
                     DirectCast(obj.OwnerId.Target, BlockTableRecord).Entities.Remove(DirectCast(obj, Entity))
                 End If
