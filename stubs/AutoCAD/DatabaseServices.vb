@@ -655,9 +655,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 pair.Key.Restore(pair.Value)
             Next
             For Each obj In Created
-                If TypeOf obj Is Entity AndAlso Not obj.OwnerId.IsNull AndAlso TypeOf obj.OwnerId.Target Is BlockTableRecord Then
-                    DirectCast(obj.OwnerId.Target, BlockTableRecord).Entities.Remove(DirectCast(obj, Entity))
-                End If
+                TryCast(obj.OwnerId.Target, BlockTableRecord)?.Entities.Remove(TryCast(obj, Entity))
             Next
         End Sub
 
