@@ -14,9 +14,7 @@ Public Module AcadHost
     Public Sub Main(args As String())
         Application.DocumentManager.Open(If(args.Length > 0, args(0), Nothing))
         Do
-            Console.Write(vbLf & "Command: ")
-            Dim line = Console.In.ReadLine()
-            If Console.IsInputRedirected Then Console.WriteLine(If(line, ""))
+            Dim line = Editor.Ask("Command: ")
             If line Is Nothing OrElse line.Trim().ToUpperInvariant() = "QUIT" Then Exit Do
             Execute(line)
         Loop

@@ -175,7 +175,7 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Sub
 
         ''' <summary>Writes the prompt and reads one line; Nothing at the end of input.</summary>
-        Private Function Ask(prompt As String) As String
+        Friend Shared Function Ask(prompt As String) As String
             Console.Write(vbLf & prompt)
             Dim line = Console.In.ReadLine()
             If Console.IsInputRedirected Then Console.WriteLine(If(line, ""))
