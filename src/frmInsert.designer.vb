@@ -158,7 +158,6 @@ Partial Class frmInsert
         Me.UnitsComboBox.DisplayMember = "Text"
         Me.UnitsComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.UnitsComboBox.FormattingEnabled = True
-        Me.UnitsComboBox.ItemHeight = 13
         Me.UnitsComboBox.Items.AddRange(New Object() {"millimeters (mm)", "centimeters (cm)", "decimeters (dm)", "meters (m)", "kilometers (km)", "inches (in)", "feet (ft)"})
         Me.UnitsComboBox.Location = New System.Drawing.Point(181, 130)
         Me.UnitsComboBox.Name = "cbUnits"

@@ -326,7 +326,6 @@ Partial Class frmSpotElv
         Me.cbUnits.DisplayMember = StringTable.GetString34()
         Me.cbUnits.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbUnits.FormattingEnabled = True
-        Me.cbUnits.ItemHeight = 13
         Me.cbUnits.Items.AddRange(New Object() {StringTable.GetString100(), StringTable.GetString101(), StringTable.GetString102(), StringTable.GetString103(), StringTable.GetString104(), StringTable.GetString105(), StringTable.GetString106()})
         Me.cbUnits.Location = New System.Drawing.Point(350, 453)
         Me.cbUnits.Name = StringTable.GetString42()
