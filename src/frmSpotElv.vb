@@ -297,6 +297,10 @@ Public Class frmSpotElv
                 Case StringTable.GetString133()
                     ' CInt rounds, so 7.6 becomes 8.
                     NewCell.Value = CInt(Val(NewCell.Value)).ToString()
+                Case StringTable.GetString137()
+                    ' Mono's grid raises no CurrentCellDirtyStateChanged, so a unit picked there is
+                    ' applied here; on Windows that handler has applied it already.
+                    If ComboUnits2Units(NewCell.Value) <> NewCell.Tag Then DataGridView_UpdateValueDefault(e.RowIndex, ComboUnits2Units(NewCell.Value), True)
             End Select
             If NewCell.ColumnIndex = 10 Then
                 Color2CellColor(NewCell, colorIndex)

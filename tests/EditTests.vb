@@ -237,6 +237,26 @@ Public Class EditTests
     End Sub
 
     <Fact>
+    Public Sub AUnitPickedInARowsUnitsCellConvertsThatRowAtOnce()
+        ThreeMarkers()
+        EditLicensed(Sub(d)
+            Dim pickCentimetres = Sub()
+                                      d.SpreadSheet.CurrentCell = Row(d, "1").Cells("Units")
+                                      d.SpreadSheet.BeginEdit(True)
+                                      DirectCast(d.SpreadSheet.EditingControl, ComboBox).SelectedItem = "cm"
+                                      d.SpreadSheet.CurrentCell = Row(d, "1").Cells("X")
+                                  End Sub
+            pickCentimetres()
+            Assert.Equal({"10235.00", "98.50"}, {Row(d, "1").Cells("Elevation").Value, Row(d, "2").Cells("Elevation").Value})
+            d.mnuUndo.PerformClick()
+            Assert.Equal({"102.35", "m"}, {Row(d, "1").Cells("Elevation").Value, Row(d, "1").Cells("Units").Value})
+            pickCentimetres()
+            d.OkButton.PerformClick()
+        End Sub)
+        Assert.Equal({"10235.00cm", "98.50m", "12.50cm"}, Markers().Select(Function(m) Drive.Att(m, "ELEVATION").TextString).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub CopyPasteAndZoom()
         ThreeMarkers()
         Dim reported = False
