@@ -300,7 +300,8 @@ Public Class frmSpotElv
                 Case StringTable.GetString137()
                     ' Mono's grid raises no CurrentCellDirtyStateChanged, so a unit picked there is
                     ' applied here; on Windows that handler has applied it already.
-                    If ComboUnits2Units(NewCell.Value) <> NewCell.Tag Then DataGridView_UpdateValueDefault(e.RowIndex, ComboUnits2Units(NewCell.Value), True)
+                    Dim newUnits As UnitsValue = ComboUnits2Units(NewCell.Value)
+                    If newUnits <> NewCell.Tag Then DataGridView_UpdateValueDefault(e.RowIndex, newUnits, True)
             End Select
             If NewCell.ColumnIndex = 10 Then
                 Color2CellColor(NewCell, colorIndex)
