@@ -38,8 +38,9 @@ Public Class frmInsert
 
     Private Sub txNumber_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumberInput.Validated
         ' Val reads only the leading number and CInt rounds half to even, so "12.5kg" becomes "12"
-        ' and text with no number becomes "0". Values beyond the Integer range throw.
-        Me.NumberInput.Text = CStr(CInt(Val(Me.NumberInput.Text)))
+        ' and text with no number, or a number beyond the Integer range, becomes "0".
+        Dim number As Double = Val(Me.NumberInput.Text)
+        Me.NumberInput.Text = CStr(If(Math.Abs(number) < Integer.MaxValue, CInt(number), 0))
     End Sub
 
     Private Sub btOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click

@@ -42,9 +42,6 @@ Public Class frmSpotElv
         ' written.
         If AppStartup.License.CheckLicenseOrTrial(False, 0, False) <> AppStartup.GetStatusText() Then Exit Sub
         OKClick = True
-        ' previousUnits follows every precision combo change, so this keeps the precision last
-        ' chosen in the dialog.
-        SelectionHelpers.Precision = previousUnits
 
         'Use only columns
         If chShowUnits.CheckState <> CheckState.Indeterminate Then My.Settings.ShowUnits = chShowUnits.CheckState = CheckState.Checked
@@ -167,8 +164,9 @@ Public Class frmSpotElv
         cbPrecision.Items.Add(StringTable.GetString47())
         cbPrecision.Items.Add(StringTable.GetString48())
         ' Setting SelectedIndex raises cbPrecision_SelectedIndexChanged, so
-        ' SelectionHelpers.Precision and previousUnits already change here, before the spot's own
-        ' precision is read.
+        ' SelectionHelpers.Precision already changes here, before the spot's own precision is
+        ' read. previousUnits keeps the one in effect before, for Cancel.
+        previousUnits = SelectionHelpers.Precision
         cbPrecision.SelectedIndex = 0
 
         cbDisplay.Items.Add(StringTable.GetString165())
@@ -182,7 +180,6 @@ Public Class frmSpotElv
             ' the whole dialog. It must be a BlockReference, or DirectCast throws.
             Dim pnt As New SpotElevationBlock(DirectCast(myFilteredSet.GetObjectIds()(0).GetObject(OpenMode.ForRead), BlockReference))
             'Store each part and the bad data into the spreadsheet
-            previousUnits = SelectionHelpers.Precision
             If pnt.Precision = StringTable.GetString49() Or pnt.Precision Like StringTable.GetString168() Then
                 cbPrecision.SelectedItem = StringTable.GetString48()
                 SelectionHelpers.Precision = StringTable.GetString49()
@@ -194,7 +191,6 @@ Public Class frmSpotElv
             ' assignment throw.
             cbDisplay.SelectedIndex = pnt.Visibility
             ' A fresh Collection here means Count > 0 afterwards shows that spots were loaded.
-            ' CellEndEdit relies on that.
             selStored = New Collection()
             AddPointsToTable(myFilteredSet)
             UpdateStatus()
@@ -231,10 +227,10 @@ Public Class frmSpotElv
                     ' and item(2) is replaced by the combo cell at the end.
                     Dim item(6) As String
                     item(0) = CStr(pt.LabelNumber)
-                    item(1) = pt.Thickness.ToString(SelectionHelpers.Precision)
+                    item(1) = pt.Thickness.ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
                     item(2) = StringTable.GetString49()
-                    item(3) = pt.X.ToString(SelectionHelpers.Precision)
-                    item(4) = pt.Y.ToString(SelectionHelpers.Precision)
+                    item(3) = pt.X.ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
+                    item(4) = pt.Y.ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
                     item(5) = pt.Caption
                     item(6) = pt.Handle
                     Dim NewRow As DataGridViewRow = .Rows(.Rows.Add(item))
@@ -249,7 +245,7 @@ Public Class frmSpotElv
                     NewCellColor(NewRow.Cells(StringTable.GetString152()), pt.Block.ColorIndex)
                     NewCellColor(NewRow.Cells(StringTable.GetString152()))
 
-                    NewRow.Cells(StringTable.GetString155()).Value = pt.Scale.ToString(SelectionHelpers.Precision)
+                    NewRow.Cells(StringTable.GetString155()).Value = pt.Scale.ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
                     NewRow.Cells(StringTable.GetString155()).Tag = pt.Scale
                     ' ChangeValue is False, so the elevation keeps the block's own units and is
                     ' not converted.
@@ -283,7 +279,8 @@ Public Class frmSpotElv
         ' edit does not close the dialog.
         MyBase.CancelButton = CancelButton
         ' applyingChanges stops re-entry from the cell writes below and from code-driven edits.
-        If selStored.Count = 0 OrElse applyingChanges Then Exit Sub
+        ' Rows pasted into a dialog opened without spots are edited here too.
+        If applyingChanges Then Exit Sub
         applyingChanges = True
 
         With SpreadSheet
@@ -293,7 +290,7 @@ Public Class frmSpotElv
                     ' Val reads up to the first non-numeric character: "12.5m" gives Tag 12.5 and
                     ' Value "12.5". The text is not reformatted to the precision here.
                     NewCell.Tag = Val(NewCell.Value)
-                    NewCell.Value = NewCell.Tag.ToString
+                    NewCell.Value = CDbl(NewCell.Tag).ToString(Globalization.CultureInfo.InvariantCulture)
                 Case StringTable.GetString133()
                     ' CInt rounds, so 7.6 becomes 8.
                     NewCell.Value = CInt(Val(NewCell.Value)).ToString()
@@ -531,16 +528,15 @@ Public Class frmSpotElv
             SelectionHelpers.Precision = cbPrecision.SelectedItem
         End If
 
-        previousUnits = SelectionHelpers.Precision
         'Reload the screen with the new precision
         applyingChanges = True
         With SpreadSheet
             ' Only the display text is rebuilt from Tag. The stored numbers keep full precision.
             For Each Row As DataGridViewRow In SpreadSheet.Rows
-                Row.Cells(StringTable.GetString139()).Value = Val(Row.Cells(StringTable.GetString139()).Tag).ToString(SelectionHelpers.Precision)
-                Row.Cells(StringTable.GetString141()).Value = Val(Row.Cells(StringTable.GetString141()).Tag).ToString(SelectionHelpers.Precision)
-                Row.Cells(StringTable.GetString135()).Value = Val(Row.Cells(StringTable.GetString135()).Tag).ToString(SelectionHelpers.Precision)
-                Row.Cells(StringTable.GetString155()).Value = Val(Row.Cells(StringTable.GetString155()).Tag).ToString(SelectionHelpers.Precision)
+                Row.Cells(StringTable.GetString139()).Value = Val(Row.Cells(StringTable.GetString139()).Tag).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
+                Row.Cells(StringTable.GetString141()).Value = Val(Row.Cells(StringTable.GetString141()).Tag).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
+                Row.Cells(StringTable.GetString135()).Value = Val(Row.Cells(StringTable.GetString135()).Tag).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
+                Row.Cells(StringTable.GetString155()).Value = Val(Row.Cells(StringTable.GetString155()).Tag).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
             Next
         End With
         applyingChanges = False
@@ -611,7 +607,7 @@ Public Class frmSpotElv
                         ' The shift is added in each row's own elevation units: a Tag of 102.35
                         ' with -0.5 becomes 101.85.
                         .Cells(StringTable.GetString135()).Tag = .Cells(StringTable.GetString135()).Tag + DatumAdjustment
-                        .Cells(StringTable.GetString135()).Value = Val(.Cells(StringTable.GetString135()).Tag).ToString(SelectionHelpers.Precision)
+                        .Cells(StringTable.GetString135()).Value = Val(.Cells(StringTable.GetString135()).Tag).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
                     End With
                 Next
             End With
@@ -670,7 +666,7 @@ Public Class frmSpotElv
         If ChangeValue Then
             Dim oldvalue As UnitsValue = myRow.Cells(StringTable.GetString137()).Tag
             myRow.Cells(StringTable.GetString135()).Tag = CadHelpers.ConvertUnits(myRow.Cells(StringTable.GetString135()).Tag, oldvalue, newUnits)
-            myRow.Cells(StringTable.GetString135()).Value = Val(myRow.Cells(StringTable.GetString135()).Tag).ToString(SelectionHelpers.Precision)
+            myRow.Cells(StringTable.GetString135()).Value = Val(myRow.Cells(StringTable.GetString135()).Tag).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
         End If
 
         NewCell.Tag = newUnits
@@ -701,15 +697,15 @@ Public Class frmSpotElv
                 With SpreadSheet.Rows(SpreadSheet.Rows.Add())
                     .Cells(StringTable.GetString133()).Value = rowItem(0)
                     .Cells(StringTable.GetString135()).Tag = rowItem(1)
-                    .Cells(StringTable.GetString135()).Value = Val(rowItem(1)).ToString(SelectionHelpers.Precision)
+                    .Cells(StringTable.GetString135()).Value = Val(rowItem(1)).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
                     'Setting values directly
                     DataGridView_UpdateValueDefault(.Index, rowItem(2), False)
                     .Cells(StringTable.GetString155()).Tag = rowItem(12)
-                    .Cells(StringTable.GetString155()).Value = Val(rowItem(12)).ToString(SelectionHelpers.Precision)
+                    .Cells(StringTable.GetString155()).Value = Val(rowItem(12)).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
                     .Cells(StringTable.GetString139()).Tag = rowItem(3)
-                    .Cells(StringTable.GetString139()).Value = Val(rowItem(3)).ToString(SelectionHelpers.Precision)
+                    .Cells(StringTable.GetString139()).Value = Val(rowItem(3)).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
                     .Cells(StringTable.GetString141()).Tag = rowItem(4)
-                    .Cells(StringTable.GetString141()).Value = Val(rowItem(4)).ToString(SelectionHelpers.Precision)
+                    .Cells(StringTable.GetString141()).Value = Val(rowItem(4)).ToString(SelectionHelpers.Precision, Globalization.CultureInfo.InvariantCulture)
                     .Cells(StringTable.GetString142()).Value = rowItem(5)
                     .Cells(StringTable.GetString144()).Value = rowItem(6)
                     .Tag = rowItem(7)
@@ -799,7 +795,7 @@ Public Class frmSpotElv
         For Each s In RowsFromClipboard
             CBstring = s.Split(vbTab)
             Dim OK As Boolean = False
-            If CBstring.Length >= 4 Then
+            If CBstring.Length >= 5 Then
                 'Filter here to eliminate any string that is not an integer, unit chart, or decimal
                 If IsNumeric(CBstring(0)) And IsNumeric(CBstring(1)) And IsNumeric(CBstring(3)) And IsNumeric(CBstring(4)) Then
                     ReDim Preserve CBstring(7)
@@ -814,7 +810,9 @@ Public Class frmSpotElv
                         .Cells(StringTable.GetString139()).Value = CBstring(3)
                         .Cells(StringTable.GetString141()).Value = CBstring(4)
                         .Cells(StringTable.GetString142()).Value = CBstring(5)
-                        .Cells(StringTable.GetString152()).Value = CBstring(6)
+                        ' A line without the colour or scale field gets ByLayer and scale 1, as a
+                        ' block created on OK has.
+                        .Cells(StringTable.GetString152()).Value = If(CBstring(6), StringTable.GetString159())
                         Color2CellColor(.Cells(StringTable.GetString152()), colorIndex)
                         NewCellColor(.Cells(StringTable.GetString152()))
                         'Get Initial Values
@@ -822,8 +820,8 @@ Public Class frmSpotElv
                         .Cells(StringTable.GetString135()).Tag = Val(CBstring(1))
                         .Cells(StringTable.GetString139()).Tag = Val(CBstring(3))
                         .Cells(StringTable.GetString141()).Tag = Val(CBstring(4))
-                        .Cells(StringTable.GetString155()).Value = CBstring(7)
-                        .Cells(StringTable.GetString155()).Tag = Val(CBstring(7))
+                        .Cells(StringTable.GetString155()).Value = If(CBstring(7), 1.ToString())
+                        .Cells(StringTable.GetString155()).Tag = Val(.Cells(StringTable.GetString155()).Value)
                         LastKey += 1
                         .Cells(StringTable.GetString150()).Value = LastKey.ToString
                         ' Pasted rows are left selected, so a following renumber or datum shift

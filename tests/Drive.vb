@@ -68,6 +68,20 @@ Public Module Drive
         End Using
     End Function
 
+    ''' <summary>Adds a reference to a block of this name that has no entities or attributes.</summary>
+    Public Function AddEmptyBlock(db As Database, name As String, position As Autodesk.AutoCAD.Geometry.Point3d) As BlockReference
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim block As BlockReference
+            Using empty As New Database(False, True)
+                block = New BlockReference(position, db.Insert(name, empty, True))
+            End Using
+            DirectCast(tr.GetObject(db.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(block)
+            tr.AddNewlyCreatedDBObject(block, True)
+            tr.Commit()
+            Return block
+        End Using
+    End Function
+
     ''' <summary>The marker's attribute reference of this tag.</summary>
     Public Function Att(marker As BlockReference, tag As String) As AttributeReference
         Using tr = marker.Database.TransactionManager.StartTransaction()

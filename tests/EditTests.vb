@@ -127,7 +127,9 @@ Public Class EditTests
     <Fact>
     Public Sub OkIsRefusedWithoutALicenceAndCancelWritesNothing()
         ThreeMarkers()
+        My.MySettings.Default.Precision = "0.000"
         Edit(Sub(d)
+                 d.cbPrecision.SelectedItem = "0.0"
                  Assert.True(d.cmdAct.Visible)
                  d.cmdAct.PerformClick()
                  Assert.True(d.cmdAct.Visible)
@@ -140,6 +142,36 @@ Public Class EditTests
                  d.CancelButton.PerformClick()
              End Sub)
         Assert.Equal({"1", "2", "3"}, Markers().Select(Function(m) Drive.Att(m, "NUMBER").TextString).ToArray())
+        Assert.Equal("0.000", My.MySettings.Default.Precision)
+    End Sub
+
+    <Fact>
+    Public Sub ElevationsKeepTheirDecimalsWhereTheDecimalSeparatorIsAComma()
+        Drive.Open()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Drive.Run("SPINSERT", "10,10", "102.35", "")
+            EditLicensed(Sub(d)
+                Dim cell = d.SpreadSheet.Rows(0).Cells("Elevation")
+                Type(d, cell, CStr(cell.Value))
+                d.OkButton.PerformClick()
+            End Sub)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal("102.35m", Drive.Att(Markers().Single(), "ELEVATION").TextString)
+    End Sub
+
+    <Fact>
+    Public Sub AMarkerWithoutAnElevationAttributeIsStillWritten()
+        Drive.AddEmptyBlock(Drive.Open(), "SPOTELEV", New Autodesk.AutoCAD.Geometry.Point3d(10, 0, 0))
+        Dim output = EditLicensed(Sub(d)
+            Type(d, d.SpreadSheet.Rows(0).Cells("X"), "45")
+            d.OkButton.PerformClick()
+        End Sub)
+        Assert.DoesNotContain("could not be written", output)
+        Assert.Equal(45, Markers().Single().Position.X, 6)
     End Sub
 
     <Fact>
@@ -283,5 +315,27 @@ Public Class EditTests
         Assert.Equal({40.0, 50.0}, {pasted.Position.X, pasted.Position.Y})
         Assert.Equal({"7", "1.50cm", "New"}, {"NUMBER", "ELEVATION", "GROUP"}.Select(Function(t) Drive.Att(pasted, t).TextString).ToArray())
         Assert.Equal(3, pasted.ColorIndex)
+    End Sub
+
+    <Fact>
+    Public Sub RowsPastedIntoAnEmptyDialogGetDefaultsAndTakeEdits()
+        Drive.Open()
+        Dim reported = False
+        EditLicensed(Sub(d)
+            ' six fields: no colour and scale; four fields: too few
+            Clipboard.SetText("9" & vbTab & "3" & vbTab & "m" & vbTab & "70" & vbTab & "80" & vbTab & "Six" & vbCrLf & "8" & vbTab & "2" & vbTab & "m" & vbTab & "60")
+            Drive.OnDialog(Of Form)(Sub(box)
+                                        reported = True
+                                        box.Close()
+                                    End Sub, d)
+            d.mnuPaste.PerformClick()
+            Type(d, Row(d, "9").Cells("X"), "45")
+            d.OkButton.PerformClick()
+        End Sub)
+        Assert.True(reported, "the line of four fields is reported")
+        Dim pasted = Markers().Single()
+        Assert.Equal({45.0, 80.0}, {pasted.Position.X, pasted.Position.Y})
+        Assert.Equal(256, pasted.ColorIndex)
+        Assert.Equal(1, pasted.ScaleFactors.X, 6)
     End Sub
 End Class

@@ -57,13 +57,8 @@ Public Class RotationTests
     Public Sub OverruleKeepsScaleAndDisplacementAndLeavesOtherBlocks()
         Dim db = Drive.Open()
         Drive.Run("SPINSERT", "10,0", "5", "")
-        Dim other As BlockReference
+        Dim other = Drive.AddEmptyBlock(db, "OTHER", New Point3d(10, 0, 0))
         Using tr = db.TransactionManager.StartTransaction()
-            Using empty As New Database(False, True)
-                other = New BlockReference(New Point3d(10, 0, 0), db.Insert("OTHER", empty, True))
-            End Using
-            DirectCast(tr.GetObject(db.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(other)
-            tr.AddNewlyCreatedDBObject(other, True)
             Dim turnAndDouble = Matrix3d.Scaling(2, Point3d.Origin) * Matrix3d.Rotation(Math.PI / 2, Vector3d.ZAxis, Point3d.Origin)
             Marker().TransformBy(turnAndDouble)
             other.TransformBy(turnAndDouble)
@@ -84,6 +79,14 @@ Public Class RotationTests
             Assert.True(SelleTra.Commands.ValidCadVersion(25.1))
             CoreApp.SetSystemVariable("ACADVER", "25.1s (LMS Tech)")
             Assert.True(SelleTra.Commands.ValidCadVersion(25.1))
+            ' the version reads the same where the decimal separator is a comma
+            Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                Assert.True(SelleTra.Commands.ValidCadVersion(25.1))
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
             CoreApp.SetSystemVariable("ACADVER", "26.0s (LMS Tech)")
             Assert.False(SelleTra.Commands.ValidCadVersion(25.1))
             Dim shown = False

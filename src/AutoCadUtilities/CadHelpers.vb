@@ -136,7 +136,7 @@ Partial Module CadHelpers
 
     ' Auxiliary function to read unit-related
     ' system variables of the current session
-    Public Function ReadSystemVariable(isSet As Boolean, factor As Double, Optional document As Object = Nothing) As Double
+    Public Function ReadSystemVariable(ByRef isSet As Boolean, factor As Double, Optional document As Object = Nothing) As Double
         ' in case no parameter passed, 
         ' use current drawing as default
         If document Is Nothing Then

@@ -29,7 +29,7 @@ Namespace AutoCadUtilities
             If strTag Like StringTable.GetString200() Then
                 strTag = strTag.Substring(1)
             End If
-            Return IsNumeric(strTag.Substring(0, 1))
+            Return IsNumeric(Left(strTag, 1))
 
         End Function
 

@@ -144,7 +144,7 @@ Namespace AutoCadUtilities
         End Property
 
         Public Sub SetHighlight(Evd As Boolean)
-            pBlkRef.Highlight()
+            If Evd Then pBlkRef.Highlight() Else pBlkRef.Unhighlight()
         End Sub
 
         Public Property Precision() As String
@@ -183,7 +183,7 @@ Namespace AutoCadUtilities
                 Me.Units = Units
                 pAttributeValue.UpgradeOpen()
                 pAttributeValue.Thickness = wElevation
-                pAttributeValue.TextString = wElevation.ToString(wCurrentFormat) &
+                pAttributeValue.TextString = wElevation.ToString(wCurrentFormat, Globalization.CultureInfo.InvariantCulture) &
                     IIf(My.Settings.ShowUnits, CadHelpers.GetUnitName(Me.Units), StringTable.GetString49())
             End If
         End Sub
@@ -204,15 +204,16 @@ Namespace AutoCadUtilities
             End Get
             Set(value As Double)
                 Dim pAttributeValue As AttributeReference = Me.FindAttribute(StringTable.GetString134(), Nothing)
+                If IsNothing(pAttributeValue) Then Exit Property
                 pAttributeValue.UpgradeOpen()
                 pAttributeValue.Thickness = value
                 ' A format set by the Precision setter takes priority over the one read back from
                 ' the text.
                 If m_strTag <> StringTable.GetString49() Then
-                    pAttributeValue.TextString = value.ToString(m_strTag.Trim) &
+                    pAttributeValue.TextString = value.ToString(m_strTag.Trim, Globalization.CultureInfo.InvariantCulture) &
                         IIf(My.Settings.ShowUnits, CadHelpers.GetUnitName(Me.Units), StringTable.GetString49())
                 Else
-                    pAttributeValue.TextString = value.ToString(Me.Precision) &
+                    pAttributeValue.TextString = value.ToString(Me.Precision, Globalization.CultureInfo.InvariantCulture) &
                         IIf(My.Settings.ShowUnits, CadHelpers.GetUnitName(Me.Units), StringTable.GetString49())
                 End If
             End Set

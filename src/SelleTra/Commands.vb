@@ -21,7 +21,7 @@ Public Class Commands
         Dim r = False
         Dim Version = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable(StringTable.GetString212())
         Dim v As Double
-        If Version IsNot Nothing AndAlso Double.TryParse(Version.ToString.Substring(0, 4), v) Then
+        If Version IsNot Nothing AndAlso Double.TryParse(Version.ToString.Substring(0, 4), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, v) Then
             If v <= maxversion Then r = True 'validated as ok version
         End If
         Return r

@@ -14,8 +14,7 @@ Public Class KeepStraightOverrule
     Inherits TransformOverrule
 
     Public Overrides Sub TransformBy(entity As Entity, transform As Matrix3d)
-        ' When there is no current document, the transform is not applied at all, including the
-        ' base call.
+        ' When there is no current document, only the base call applies the transform.
         If JTBW_AutoCAD.Commons1.ThisDocument IsNot Nothing Then
             Dim blkEnt As BlockReference
             Dim blockScale As Double
@@ -42,7 +41,7 @@ Public Class KeepStraightOverrule
                         transform = Matrix3d.Displacement(deltaP)
                         If blkEnt.Rotation <> 0 Then
                             'compensates for previous rotation of blockref
-                            blockOCS = Matrix3d.Rotation(-blkEnt.Rotation, curUCS.Zaxis, pInsertionPoint)
+                            blockOCS = Matrix3d.Rotation(-blkEnt.Rotation, blkEnt.Normal, pInsertionPoint)
                             ' The matrix is applied after the rotation by minus Rotation about the
                             ' old insertion point. This brings the block back to rotation 0 before
                             ' it is moved.
@@ -62,8 +61,8 @@ Public Class KeepStraightOverrule
                     Exit Sub
                 End If
             End If
-            MyBase.TransformBy(entity, transform)
         End If
+        MyBase.TransformBy(entity, transform)
     End Sub
 
 

@@ -261,6 +261,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub Highlight()
         End Sub
 
+        Public Sub Unhighlight()
+        End Sub
+
         Friend Overridable ReadOnly Property DxfName As String
             Get
                 Return "ENTITY"
@@ -408,6 +411,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits Entity
         Public Property Position As Point3d
         Public Property Rotation As Double
+        ''' <summary>Blocks here lie in the XY plane.</summary>
+        Public ReadOnly Property Normal As Vector3d = Vector3d.ZAxis
         Public Property ScaleFactors As New Scale3d(1)
         Public ReadOnly Property BlockTableRecord As ObjectId
         Public ReadOnly Property AttributeCollection As AttributeCollection
