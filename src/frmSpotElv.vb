@@ -30,8 +30,10 @@ Public Class frmSpotElv
     Private EditingAColor As Boolean
     'Current last key
     Dim LastKey As Integer = 0
-    'Precision in effect before the dialog was opened
+    'Precision last chosen in the dialog, which OK keeps
     Private previousUnits As String
+    'Precision in effect before the dialog was opened, which Cancel puts back
+    Private precisionBefore As String
 
     Public Sub New()
         InitializeComponent()
@@ -42,6 +44,9 @@ Public Class frmSpotElv
         ' written.
         If AppStartup.License.CheckLicenseOrTrial(False, 0, False) <> AppStartup.GetStatusText() Then Exit Sub
         OKClick = True
+        ' previousUnits follows every precision combo change, so this keeps the precision last
+        ' chosen in the dialog.
+        SelectionHelpers.Precision = previousUnits
 
         'Use only columns
         If chShowUnits.CheckState <> CheckState.Indeterminate Then My.Settings.ShowUnits = chShowUnits.CheckState = CheckState.Checked
@@ -151,7 +156,7 @@ Public Class frmSpotElv
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
-        SelectionHelpers.Precision = previousUnits
+        SelectionHelpers.Precision = precisionBefore
         Me.Close()
     End Sub
 
@@ -163,10 +168,10 @@ Public Class frmSpotElv
         cbPrecision.Items.Add(StringTable.GetString46())
         cbPrecision.Items.Add(StringTable.GetString47())
         cbPrecision.Items.Add(StringTable.GetString48())
+        precisionBefore = SelectionHelpers.Precision
         ' Setting SelectedIndex raises cbPrecision_SelectedIndexChanged, so
-        ' SelectionHelpers.Precision already changes here, before the spot's own precision is
-        ' read. previousUnits keeps the one in effect before, for Cancel.
-        previousUnits = SelectionHelpers.Precision
+        ' SelectionHelpers.Precision and previousUnits already change here, before the spot's own
+        ' precision is read.
         cbPrecision.SelectedIndex = 0
 
         cbDisplay.Items.Add(StringTable.GetString165())
@@ -180,6 +185,7 @@ Public Class frmSpotElv
             ' the whole dialog. It must be a BlockReference, or DirectCast throws.
             Dim pnt As New SpotElevationBlock(DirectCast(myFilteredSet.GetObjectIds()(0).GetObject(OpenMode.ForRead), BlockReference))
             'Store each part and the bad data into the spreadsheet
+            previousUnits = SelectionHelpers.Precision
             If pnt.Precision = StringTable.GetString49() Or pnt.Precision Like StringTable.GetString168() Then
                 cbPrecision.SelectedItem = StringTable.GetString48()
                 SelectionHelpers.Precision = StringTable.GetString49()
@@ -528,6 +534,7 @@ Public Class frmSpotElv
             SelectionHelpers.Precision = cbPrecision.SelectedItem
         End If
 
+        previousUnits = SelectionHelpers.Precision
         'Reload the screen with the new precision
         applyingChanges = True
         With SpreadSheet
