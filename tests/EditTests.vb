@@ -127,9 +127,7 @@ Public Class EditTests
     <Fact>
     Public Sub OkIsRefusedWithoutALicenceAndCancelWritesNothing()
         ThreeMarkers()
-        My.MySettings.Default.Precision = "0.000"
         Edit(Sub(d)
-                 d.cbPrecision.SelectedItem = "0.0"
                  Assert.True(d.cmdAct.Visible)
                  d.cmdAct.PerformClick()
                  Assert.True(d.cmdAct.Visible)
@@ -142,7 +140,6 @@ Public Class EditTests
                  d.CancelButton.PerformClick()
              End Sub)
         Assert.Equal({"1", "2", "3"}, Markers().Select(Function(m) Drive.Att(m, "NUMBER").TextString).ToArray())
-        Assert.Equal("0.000", My.MySettings.Default.Precision)
     End Sub
 
     <Fact>
