@@ -18,8 +18,6 @@ Public Class KeepStraightOverrule
         If JTBW_AutoCAD.Commons1.ThisDocument IsNot Nothing Then
             Dim blkEnt As BlockReference
             Dim blockScale As Double
-            Dim curUserWCStobj As Matrix3d = JTBW_AutoCAD.Commons1.ThisEditor.CurrentUserCoordinateSystem
-            Dim curUCS As CoordinateSystem3d = curUserWCStobj.CoordinateSystem3d
             Dim movP As Point3d
             Dim deltaP As Vector3d
             blkEnt = CType(entity, BlockReference)
