@@ -10,7 +10,7 @@ Imports Autodesk.AutoCAD.Geometry
 Namespace SelleTra
 Public Class Commands
     
-    Private Shared gc As Int32 = 1
+    Private Shared nextNumber As Int32 = 1
     
     ''' <summary>
     ''' Returns True only when the first four characters of the system variable parse as a number no
@@ -32,8 +32,8 @@ Public Class Commands
     ''' reference is checked first. With LockRotation off, it removes and clears the overrule.
     ''' </summary>
     Friend Shared Sub ApplyRotationLock()
-        Dim minversion = 25.1
-        If Not ValidCadVersion(minversion) Then
+        Dim maxversion = 25.1
+        If Not ValidCadVersion(maxversion) Then
             MessageBox.Show(StringTable.GetString213(), StringTable.GetString214(), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -67,8 +67,8 @@ Public Class Commands
     
     <CommandMethod("JTBWPLUGINS", "SPEDITPROPS", CommandFlags.Modal)> _
     Public Shared Sub SpotElevProperties()
-        Dim minversion = 25.1
-        If Not ValidCadVersion(minversion) Then
+        Dim maxversion = 25.1
+        If Not ValidCadVersion(maxversion) Then
             MessageBox.Show(StringTable.GetString213(), StringTable.GetString214(), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -92,8 +92,8 @@ Public Class Commands
     
     <CommandMethod("JTBWPLUGINS", "SPSETTINGS", CommandFlags.Modal)> _
     Public Shared Sub SpotElvSettings()
-        Dim minversion = 25.1
-        If Not ValidCadVersion(minversion) Then
+        Dim maxversion = 25.1
+        If Not ValidCadVersion(maxversion) Then
             MessageBox.Show(StringTable.GetString213(), StringTable.GetString214(), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -106,8 +106,8 @@ Public Class Commands
     
     <CommandMethod("JTBWPLUGINS", "SPINSERT", CommandFlags.Modal)> _
     Public Shared Sub SpotElevInsertPrompt()
-        Dim minversion = 25.1
-        If Not ValidCadVersion(minversion) Then
+        Dim maxversion = 25.1
+        If Not ValidCadVersion(maxversion) Then
             MessageBox.Show(StringTable.GetString213(), StringTable.GetString214(), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -136,19 +136,19 @@ Public Class Commands
                 ppres = ThisEditor.GetPoint(pntoptions)
                 If ppres.Status <> PromptStatus.OK Then Exit While
                 If dlog Is Nothing Then
-                    strprompt.Message = StringTable.GetString220() & gc.ToString & StringTable.GetString221()
+                    strprompt.Message = StringTable.GetString220() & nextNumber.ToString & StringTable.GetString221()
                     strres = ThisEditor.GetString(strprompt)
                 End If
                 ' strres keeps its last value after the dialog takes over, so the exit test below
                 ' still sees the earlier answer.
                 If dlog IsNot Nothing OrElse strres.StringResult.ToUpper = StringTable.GetString222() Then 'user asked to change settings
                     dlog = New frmInsert
-                    dlog.Open(gc, lastunit)
+                    dlog.Open(nextNumber, lastunit)
                     Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlog)
                     If dlog.DialogResult = DialogResult.OK Then
                         My.Settings.ShowUnits = dlog.ShowUnitsCheckBox.Checked
                         ' Val gives 0 for non-numeric input, so numbering would restart at 0.
-                        gc = CInt(Val(dlog.NumberInput.Text))
+                        nextNumber = CInt(Val(dlog.NumberInput.Text))
                         If dlog.PrecisionComboBox.Text = StringTable.GetString48() Then
                             SelectionHelpers.Precision = StringTable.GetString49()
                         Else
@@ -196,28 +196,28 @@ Public Class Commands
     End Sub
     
     Public Shared Function insertSpot(inspo As Point3d, ByRef strRes As String, scale As Double) As Boolean
-        Dim a, b As String
+        Dim spotName, elevationText As String
         ' Only the first two parts count, as name and elevation. A single value is the elevation
         ' if it reads as one, otherwise the name.
-        Dim t As String() = Split(strRes.Trim, StringTable.GetString226())
-        If t.Length >= 2 Then
-            a = t(0).Trim
-            b = t(1).Trim
+        Dim parts As String() = Split(strRes.Trim, StringTable.GetString226())
+        If parts.Length >= 2 Then
+            spotName = parts(0).Trim
+            elevationText = parts(1).Trim
         Else
             If SelectionHelpers.IsValidElevation(strRes) Then
-                a = StringTable.GetString49()
-                b = strRes
+                spotName = StringTable.GetString49()
+                elevationText = strRes
             Else
-                b = StringTable.GetString49()
-                a = strRes
+                elevationText = StringTable.GetString49()
+                spotName = strRes
             End If
         End If
-        Dim spot As SpotElevationBlock = Nothing
+        Dim spot As SpotElevationBlock
         Dim tr As Transaction = SelectionHelpers.Drawing.Transaction
         Dim btr As BlockTableRecord = SelectionHelpers.Drawing.CurSpace(OpenMode.ForRead)
         spot = New SpotElevationBlock(inspo, scale)
-        Dim units As Double
-        Dim precision As UnitsValue
+        Dim elevation As Double
+        Dim units As UnitsValue
         If spot.Block Is Nothing Then
             ThisEditor.WriteMessage(StringTable.GetString227())
             ' Disposes the caller's transaction, so the caller must not commit after a False
@@ -227,19 +227,19 @@ Public Class Commands
         Else
             ' With no precision set, the precision is taken from this elevation's own suffix and
             ' reset to empty at the end, so it applies to this marker only.
-            Dim startsSettingsUnit As Boolean = (SelectionHelpers.Precision = StringTable.GetString49())
-            CadHelpers.ParseLength(b, units, precision, False)
-            If startsSettingsUnit Then
-                SelectionHelpers.Precision = CadHelpers.NormalizeNumericSuffix(b)
+            Dim precisionFromText As Boolean = (SelectionHelpers.Precision = StringTable.GetString49())
+            CadHelpers.ParseLength(elevationText, elevation, units, False)
+            If precisionFromText Then
+                SelectionHelpers.Precision = CadHelpers.NormalizeNumericSuffix(elevationText)
             End If
-            spot.ApplyThickness(units, precision, SelectionHelpers.Precision)
-            spot.LabelNumber = gc
+            spot.ApplyThickness(elevation, units, SelectionHelpers.Precision)
+            spot.LabelNumber = nextNumber
             ' The shared counter moves on only after a marker was created. The next marker gets
             ' the following number, and this carries across commands in the session.
-            gc = gc + 1
+            nextNumber = nextNumber + 1
             spot.Visibility = SpotElevationBlock.VisibilityState.Shown
 
-            If a <> StringTable.GetString49() Then 'if elevation name not blank add to drawing
+            If spotName <> StringTable.GetString49() Then 'if elevation name not blank add to drawing
                 'CREATE TEXT OBJECT AND ADD TO DRAWING
                 Dim attref As AttributeReference
                 Dim txt As New DBText()
@@ -250,13 +250,13 @@ Public Class Commands
                 ' height 2 gives an offset of 2.4. BaseCenter justification places text by
                 ' AlignmentPoint, so both points are set.
                 txt.Position = New Point3d(inspo.X, inspo.Y + txt.Height * 1.2, 0)
-                txt.TextString = a
+                txt.TextString = spotName
                 txt.Justify = AttachmentPoint.BaseCenter
                 txt.AlignmentPoint = New Point3d(inspo.X, inspo.Y + txt.Height * 1.2, 0)
                 btr.AppendEntity(txt)
                 tr.AddNewlyCreatedDBObject(txt, True)
             End If
-            If startsSettingsUnit Then SelectionHelpers.Precision = StringTable.GetString49()
+            If precisionFromText Then SelectionHelpers.Precision = StringTable.GetString49()
             Return True
         End If
 
@@ -264,8 +264,8 @@ Public Class Commands
     
     <CommandMethod("JTBWPLUGINS", "SPCONVERT", CommandFlags.Modal)> _
     Public Shared Sub SpotElevConvert()
-        Dim minversion = 25.1
-        If Not ValidCadVersion(minversion) Then
+        Dim maxversion = 25.1
+        If Not ValidCadVersion(maxversion) Then
             MessageBox.Show(StringTable.GetString213(), StringTable.GetString214(), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -291,7 +291,7 @@ Public Class Commands
                             ' A conversion started but gave no marker, so the scan stops.
                             If notline = True Then Exit For
                         Else
-                            id.SetValue(spot.Block.ObjectId, i)
+                            id(i) = spot.Block.ObjectId
                             newspots.Add(spot)
                             If spot.FindAttribute(StringTable.GetString134(), Nothing).Invisible Then h = h + 1
                             i = i + 1
@@ -304,17 +304,17 @@ Public Class Commands
                     Dim pintopt As New PromptIntegerOptions(StringTable.GetString228())
                     pintopt.AllowNegative = False
                     pintopt.AllowNone = True
-                    pintopt.DefaultValue = gc
+                    pintopt.DefaultValue = nextNumber
                     Dim pintresult As PromptIntegerResult
                     pintresult = ThisEditor.GetInteger(pintopt)
                     If pintresult.Status = PromptStatus.OK Then
-                        gc = pintresult.Value
+                        nextNumber = pintresult.Value
                     End If
                     ' Numbers are assigned only after all markers exist, in selection order,
                     ' starting at the chosen value. The counter ends one past the last number.
                     For Each spot As SpotElevationBlock In newspots
-                        spot.LabelNumber = gc
-                        gc = gc + 1
+                        spot.LabelNumber = nextNumber
+                        nextNumber = nextNumber + 1
                     Next
                     ThisEditor.WriteMessage(StringTable.GetString161() & i.ToString & StringTable.GetString229())
                     ThisEditor.SetImpliedSelection(id)
@@ -335,10 +335,10 @@ Public Class Commands
         End Try
     End Sub
     
-    Friend Shared Function CreateSpotBetweenLines(a As ObjectId, b As SelectionSet, Optional ByRef notline As Boolean = False) As SpotElevationBlock
+    Friend Shared Function CreateSpotBetweenLines(firstLineId As ObjectId, selection As SelectionSet, Optional ByRef notline As Boolean = False) As SpotElevationBlock
         Dim spotelev As SpotElevationBlock = Nothing
-        Dim sp As Double = 1
-        Dim ma As Int32 = 10
+        Dim markSize As Double = 1
+        Dim searchFactor As Int32 = 10
         Dim nearest As Double
         Try
             Dim ln1, ln2 As Line
@@ -348,7 +348,7 @@ Public Class Commands
             ln1 = Nothing
             ln2 = Nothing
             'first object is first line for well described elevation (ignoring the extension line)
-            ent = a.GetObject(OpenMode.ForWrite)
+            ent = firstLineId.GetObject(OpenMode.ForWrite)
             If ent.IsErased = False Then
                 If TypeName(ent) = StringTable.GetString234() Then
                     ln1 = ent
@@ -385,9 +385,9 @@ Public Class Commands
                     Dim p As Point3d
                     v1 = ln1.StartPoint.GetVectorTo(ln1.EndPoint)
                     v2 = ln2.StartPoint.GetVectorTo(ln2.EndPoint)
-                    ' sp is a tenth of the combined length. For example, two lines of 5 give sp =
-                    ' 1, and sp * ma = 10.
-                    sp = (ln1.Length + ln2.Length) / 10
+                    ' markSize is a tenth of the combined length. For example, two lines of 5 give
+                    ' markSize = 1, and markSize * searchFactor = 10.
+                    markSize = (ln1.Length + ln2.Length) / 10
                     Dim angl = v1.GetAngleTo(v2)
                     p1 = ln1.StartPoint.Add(v1.DivideBy(2))
                     p2 = ln2.StartPoint.Add(v2.DivideBy(2))
@@ -396,31 +396,31 @@ Public Class Commands
                     p2 = New Point3d(p2.X, p2.Y, 0)
                     Dim txtid As ObjectId
                     Dim dtxt As DBText = Nothing
-                    Dim nl As Double
-                    Dim dl As Double
+                    Dim heightRatio As Double
+                    Dim distance As Double
                     'search for the nearest text of fitting height that holds a valid elevation
 
-                    For Each txtid In b.GetObjectIds
+                    For Each txtid In selection.GetObjectIds
                         Try
                             ' Non-text objects fail the cast, and the inner Catch skips them.
                             txt = txtid.GetObject(OpenMode.ForWrite)
                             If txt.IsErased Then Continue For
                             p = New Point3d(txt.Position.X, txt.Position.Y, 0)
-                            ' Text height must be in proportion to the mark. With sp * ma = 10, a
-                            ' height between 2.75 and 6.5 passes.
-                            nl = (txt.Height * 2) / (sp * ma)
-                            dl = p1.GetVectorTo(p).Length
+                            ' Text height must be in proportion to the mark. With markSize *
+                            ' searchFactor = 10, a height between 2.75 and 6.5 passes.
+                            heightRatio = (txt.Height * 2) / (markSize * searchFactor)
+                            distance = p1.GetVectorTo(p).Length
                             ' The reach grows with text length. For example, height 3 and five
                             ' characters give 10 + 3 * (1 + 2) = 19 from the first line's
                             ' midpoint.
-                            If nl > 0.55 AndAlso nl < 1.3 AndAlso dl < sp * ma + txt.Height * (1 + txt.TextString.Length * 0.4) AndAlso SelectionHelpers.IsValidElevation(txt.TextString) Then
+                            If heightRatio > 0.55 AndAlso heightRatio < 1.3 AndAlso distance < markSize * searchFactor + txt.Height * (1 + txt.TextString.Length * 0.4) AndAlso SelectionHelpers.IsValidElevation(txt.TextString) Then
                                 If dtxt Is Nothing Then
                                     dtxt = txt
-                                    nearest = dl
+                                    nearest = distance
                                 Else
                                     ' Of equal distances, the first text found is kept.
-                                    If nearest > dl Then
-                                        nearest = dl
+                                    If nearest > distance Then
+                                        nearest = distance
                                         dtxt = txt
                                     End If
                                 End If
@@ -438,9 +438,9 @@ Public Class Commands
                         If p1.GetVectorTo(p2).Length < 0.1 Then
                             'NOW START REPLACING ONE SET OF OLD ENTITIES WITH A BLOCK
                             notline = True
-                            ' The marker is scaled by sp and takes the first line's layer and
+                            ' The marker is scaled by markSize and takes the first line's layer and
                             ' colour.
-                            spotelev = New SpotElevationBlock(p1, sp)
+                            spotelev = New SpotElevationBlock(p1, markSize)
                             spotelev.Block.Layer = ln1.Layer
                             spotelev.Block.Color = ln1.Color
                             If txt IsNot Nothing Then p = New Point3d(txt.Position.X, txt.Position.Y, 0)
