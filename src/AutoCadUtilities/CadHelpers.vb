@@ -151,7 +151,6 @@ Partial Module CadHelpers
             factor = CDbl(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable(StringTable.GetString246()))
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            Dim eex As Autodesk.AutoCAD.Runtime.Exception = ex
         End Try
 
         ' return the factor read so far
@@ -168,12 +167,10 @@ Partial Module CadHelpers
     ' Auxiliary function to get the String representation or code of an AutoCAD units system object
     Public Function GetUnitName(units As UnitsValue) As String
         Dim name As String
-        ' get default unit system variable
-        Dim unitValue As UnitsValue = units
 
         ' define associated string according
-        ' to passed default unit variable
-        Select Case unitValue
+        ' to passed unit
+        Select Case units
             Case UnitsValue.Centimeters
                 name = StringTable.GetString38()
 

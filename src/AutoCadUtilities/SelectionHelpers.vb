@@ -35,14 +35,14 @@ Namespace AutoCadUtilities
 
 
         ''' <summary>
-        ''' Slectionne les lments slectionnables
+        ''' Selectionne les elements selectionnables
         ''' </summary>
         ''' <param name="allDrawingSelected"></param>
         Public Function SelectElevationBlocks(Optional allDrawingSelected As Boolean = False) As SelectionSet
 
             Dim filList(1) As TypedValue
-            filList.SetValue(New TypedValue(DxfCode.Start, StringTable.GetString201()), 0)
-            filList.SetValue(New TypedValue(DxfCode.BlockName, StringTable.GetString202()), 1)
+            filList(0) = New TypedValue(DxfCode.Start, StringTable.GetString201())
+            filList(1) = New TypedValue(DxfCode.BlockName, StringTable.GetString202())
             Dim pSelectionFilter As New SelectionFilter(filList)
             Dim selRes As PromptSelectionResult
             ' SelectAll does not take the prompt options, so objects on locked layers are rejected
@@ -64,7 +64,7 @@ Namespace AutoCadUtilities
         End Function
 
         ''' <summary>
-        ''' Slectionne les vertices de la couche Topo
+        ''' Selectionne les vertices de la couche Topo
         ''' </summary>
         Public Function SelectTopoEntities() As SelectionSet
 
@@ -72,16 +72,16 @@ Namespace AutoCadUtilities
             ' layer, inside an outer group. Opening and closing operators must stay balanced when
             ' entries are added.
             Dim filList(9) As TypedValue
-            filList.SetValue(New TypedValue(DxfCode.Operator, StringTable.GetString204()), 0)
-            filList.SetValue(New TypedValue(DxfCode.Operator, StringTable.GetString205()), 1)
-            filList.SetValue(New TypedValue(DxfCode.Start, StringTable.GetString206()), 2)
-            filList.SetValue(New TypedValue(DxfCode.LayerName, My.Settings.TopoLayerName), 3)
-            filList.SetValue(New TypedValue(DxfCode.Operator, StringTable.GetString207()), 4)
-            filList.SetValue(New TypedValue(DxfCode.Operator, StringTable.GetString205()), 5)
-            filList.SetValue(New TypedValue(DxfCode.Start, StringTable.GetString208()), 6)
-            filList.SetValue(New TypedValue(DxfCode.LayerName, My.Settings.TopoLayerName), 7)
-            filList.SetValue(New TypedValue(DxfCode.Operator, StringTable.GetString207()), 8)
-            filList.SetValue(New TypedValue(DxfCode.Operator, StringTable.GetString209()), 9)
+            filList(0) = New TypedValue(DxfCode.Operator, StringTable.GetString204())
+            filList(1) = New TypedValue(DxfCode.Operator, StringTable.GetString205())
+            filList(2) = New TypedValue(DxfCode.Start, StringTable.GetString206())
+            filList(3) = New TypedValue(DxfCode.LayerName, My.Settings.TopoLayerName)
+            filList(4) = New TypedValue(DxfCode.Operator, StringTable.GetString207())
+            filList(5) = New TypedValue(DxfCode.Operator, StringTable.GetString205())
+            filList(6) = New TypedValue(DxfCode.Start, StringTable.GetString208())
+            filList(7) = New TypedValue(DxfCode.LayerName, My.Settings.TopoLayerName)
+            filList(8) = New TypedValue(DxfCode.Operator, StringTable.GetString207())
+            filList(9) = New TypedValue(DxfCode.Operator, StringTable.GetString209())
             Dim pSelectionFilter As New SelectionFilter(filList)
 
             Dim selOpt As New PromptSelectionOptions

@@ -17,11 +17,11 @@ Namespace AutoCadUtilities
 
         Private pBlkRef As BlockReference
         Private pAcadBlkRef As JTBW_AutoCAD.AcadBlockReference
-        Private m_strTag As String
+        Private m_Format As String
         Private m_Units As UnitsValue = UnitsValue.Undefined
 
         ''' <summary>
-        ''' Initialise l'objet w partir d'un BlockReference existant
+        ''' Initialise l'objet a partir d'un BlockReference existant
         ''' </summary>
         ''' <param name="blkref"></param>
         Public Sub New(blkref As BlockReference)
@@ -30,8 +30,8 @@ Namespace AutoCadUtilities
         End Sub
 
         ''' <summary>
-        ''' Initialise l'objet l'objet w partir d'un nouveau Groupe  
-        ''' Ou avec une report d'chelle
+        ''' Initialise l'objet a partir d'un nouveau groupe,
+        ''' ou avec un report d'echelle
         ''' </summary>
         ''' <param name="insertPoint"></param>
         Public Sub New(insertPoint As Point3d, Optional blockScale As Double = 1.0)
@@ -49,10 +49,10 @@ Namespace AutoCadUtilities
 
 #End Region
 
-#Region " Proprits "
+#Region " Proprietes "
 
         ''' <summary>
-        ''' Obtient la taille du bloc rfrence
+        ''' Obtient la taille du bloc reference
         ''' </summary>
         Public Property Scale() As Double
             Get
@@ -61,9 +61,8 @@ Namespace AutoCadUtilities
                 Return Math.Abs(pBlkRef.ScaleFactors.X)
             End Get
             Set(value As Double)
-                Call Me.EnsureOK()
+                Call Me.EnsureWritable()
                 Dim matTransScale As Matrix3d
-                matTransScale = New Matrix3d
                 ' Scales by the ratio to the current scale, about the insertion point. For
                 ' example, a current scale of 2 and a new value of 5 give a factor of 2.5.
                 matTransScale = Matrix3d.Scaling(value / Me.Scale, pBlkRef.Position)
@@ -74,10 +73,10 @@ Namespace AutoCadUtilities
 #Region " Description "
 
         ''' <summary>
-        ''' Obtient une proprit (texte) de l'Qlmt spcifi partir de sa balise (TAG)
+        ''' Obtient une propriete (texte) de l'element specifie a partir de sa balise (TAG)
         ''' </summary>
-        ''' <param name="wTagname">Balise (TAG) de l'attribut  rechercher</param>
-        ''' <param name="strTextString">Proprit (texte) de l'Qlmt</param>
+        ''' <param name="wTagname">Balise (TAG) de l'attribut a rechercher</param>
+        ''' <param name="strTextString">Propriete (texte) de l'element</param>
         Public Function FindAttribute(wTagname As String, Optional strTextString As String = Nothing) As AttributeReference
             Dim wAttributeReferenceIds As List(Of ObjectId)
 
@@ -143,33 +142,33 @@ Namespace AutoCadUtilities
             End Get
         End Property
 
-        Public Sub SetHighlight(Evd As Boolean)
-            If Evd Then pBlkRef.Highlight() Else pBlkRef.Unhighlight()
+        Public Sub SetHighlight(highlight As Boolean)
+            If highlight Then pBlkRef.Highlight() Else pBlkRef.Unhighlight()
         End Sub
 
         Public Property Precision() As String
             Get
-                Dim pAttributeTag As AttributeReference = Me.FindAttribute(StringTable.GetString134(), Nothing)
-                If IsNothing(pAttributeTag) Then
+                Dim pAttributeValue As AttributeReference = Me.FindAttribute(StringTable.GetString134(), Nothing)
+                If IsNothing(pAttributeValue) Then
                     Return StringTable.GetString45()
 
                 Else
-                    Return CadHelpers.NormalizeNumericSuffix(pAttributeTag.TextString)
+                    Return CadHelpers.NormalizeNumericSuffix(pAttributeValue.TextString)
 
                 End If
 
             End Get
             Set(value As String)
                 If value = StringTable.GetString49() Then
-                    m_strTag = StringTable.GetString195()
+                    m_Format = StringTable.GetString195()
                 Else
-                    m_strTag = value
+                    m_Format = value
                 End If
                 ' Assigning Thickness to itself rewrites the value text in the new format.
-                ' m_strTag is then set back so later writes use the Precision getter again.
+                ' m_Format is then set back so later writes use the Precision getter again.
                 Thickness = Thickness
 
-                m_strTag = StringTable.GetString49()
+                m_Format = StringTable.GetString49()
             End Set
         End Property
 
@@ -209,8 +208,8 @@ Namespace AutoCadUtilities
                 pAttributeValue.Thickness = value
                 ' A format set by the Precision setter takes priority over the one read back from
                 ' the text.
-                If m_strTag <> StringTable.GetString49() Then
-                    pAttributeValue.TextString = value.ToString(m_strTag.Trim, Globalization.CultureInfo.InvariantCulture) &
+                If m_Format <> StringTable.GetString49() Then
+                    pAttributeValue.TextString = value.ToString(m_Format.Trim, Globalization.CultureInfo.InvariantCulture) &
                         IIf(My.Settings.ShowUnits, CadHelpers.GetUnitName(Me.Units), StringTable.GetString49())
                 Else
                     pAttributeValue.TextString = value.ToString(Me.Precision, Globalization.CultureInfo.InvariantCulture) &
@@ -226,12 +225,12 @@ Namespace AutoCadUtilities
                 If Me.m_Units = UnitsValue.Undefined Then
 
                     Dim xdtype As XdataType
-                    Dim CurrentUnit As Integer
-                    Dim myUnits As Integer
+                    Dim storedUnits As Integer
+                    Dim textUnits As Integer
 
                     Try
-                        ' A failed xdata read is ignored and leaves CurrentUnit at 0.
-                        CurrentUnit = GetAppXdata(Me.pBlkRef.ObjectId, StringTable.GetString196(), StringTable.GetString49(), xdtype)
+                        ' A failed xdata read is ignored and leaves storedUnits at 0.
+                        storedUnits = GetAppXdata(Me.pBlkRef.ObjectId, StringTable.GetString196(), StringTable.GetString49(), xdtype)
                     Catch ex As Exception
 
                     End Try
@@ -239,29 +238,29 @@ Namespace AutoCadUtilities
                     pAttributeValue = Me.FindAttribute(StringTable.GetString134(), Nothing)
                     If Not IsNothing(pAttributeValue) Then
                         Dim myvalueAsText As String = pAttributeValue.TextString
-                        Dim myUnit As UnitsValue = CType(myUnits, UnitsValue)
-                        CadHelpers.ParseLength(myvalueAsText, 0.0, myUnit, True)
-                        myUnits = CType(myUnit, Integer)
+                        Dim textUnit As UnitsValue = CType(textUnits, UnitsValue)
+                        CadHelpers.ParseLength(myvalueAsText, 0.0, textUnit, True)
+                        textUnits = CType(textUnit, Integer)
                     End If
                     ' If both sources agree, that unit is used. If the text gives none, the xdata
                     ' unit is used. If they disagree, the text wins and the xdata is rewritten to
                     ' match it.
-                    If myUnits = CurrentUnit Then
-                        If myUnits = 0 Then
+                    If textUnits = storedUnits Then
+                        If textUnits = 0 Then
                             'ca ne devrait pas arriver
                             Me.m_Units = CadHelpers.GetDefaultUnits()
                         Else
-                            Me.m_Units = CType(myUnits, UnitsValue)
+                            Me.m_Units = CType(textUnits, UnitsValue)
                         End If
-                    ElseIf myUnits = 0 Then
-                        Me.m_Units = CType(CurrentUnit, UnitsValue)
+                    ElseIf textUnits = 0 Then
+                        Me.m_Units = CType(storedUnits, UnitsValue)
                     Else
                         ' The reference is reopened for write, even on a locked layer, before the
                         ' xdata is written.
                         pBlkRef = SelectionHelpers.Drawing.Transaction.GetObject(pBlkRef.ObjectId, OpenMode.ForWrite, False, True)
 
-                        SetAppXdata(pBlkRef.ObjectId, StringTable.GetString196(), myUnits, XdataType.AcDbInteger16, StringTable.GetString49())
-                        Me.m_Units = CType(myUnits, UnitsValue)
+                        SetAppXdata(pBlkRef.ObjectId, StringTable.GetString196(), textUnits, XdataType.AcDbInteger16, StringTable.GetString49())
+                        Me.m_Units = CType(textUnits, UnitsValue)
 
                     End If
                 End If
@@ -283,12 +282,12 @@ Namespace AutoCadUtilities
 
         Public Property LabelNumber() As Integer
             Get
-                Dim pAttributeSheet As AttributeReference = Me.FindAttribute(StringTable.GetString123(), Nothing)
-                If IsNothing(pAttributeSheet) Then
+                Dim pAttributeTag As AttributeReference = Me.FindAttribute(StringTable.GetString123(), Nothing)
+                If IsNothing(pAttributeTag) Then
                     Return 0
                 Else
                     ' Text that does not begin with a number gives 0.
-                    Return CInt(Val(pAttributeSheet.TextString))
+                    Return CInt(Val(pAttributeTag.TextString))
                 End If
             End Get
             Set(value As Integer)
@@ -332,7 +331,7 @@ Namespace AutoCadUtilities
         End Property
 
         ''' <summary>
-        ''' Obtient ou dfinit la coordonne Est du bloc rfrence
+        ''' Obtient ou definit la coordonnee Est du bloc reference
         ''' </summary>
         Public Property X() As Double
             Get
@@ -346,7 +345,7 @@ Namespace AutoCadUtilities
         End Property
 
         ''' <summary>
-        ''' Obtient ou dfinit la coordonne Nord du bloc rfrence
+        ''' Obtient ou definit la coordonnee Nord du bloc reference
         ''' </summary>
         Public Property Y() As Double
             Get
@@ -360,13 +359,11 @@ Namespace AutoCadUtilities
         End Property
 
         ''' <summary>
-        ''' Dlacer le bloc rfrence  cette position
+        ''' Deplace le bloc reference a cette position
         ''' </summary>
         ''' <param name="Point"></param>
         Public Sub MoveTo(Point As Point3d)
-            Dim pCurUCS As CoordinateSystem3d = JTBW_AutoCAD.Commons1.ThisEditor.CurrentUserCoordinateSystem.CoordinateSystem3d
-
-            Call Me.EnsureOK()
+            Call Me.EnsureWritable()
 
             ' This is a displacement only, so rotation and scale are kept.
             Dim Movement As Matrix3d = Matrix3d.Displacement(pBlkRef.Position.GetVectorTo(Point))
@@ -376,19 +373,19 @@ Namespace AutoCadUtilities
 #End Region
 
         ''' <summary>
-        ''' Assure le block rfrence est compatible pour l'criture
+        ''' S'assure que le bloc reference est ouvert pour l'ecriture
         ''' </summary>
-        Private Function EnsureOK() As Boolean
+        Private Sub EnsureWritable()
             ' Replaces the held reference with one opened for write in the current transaction.
             pBlkRef = pBlkRef.ObjectId.GetObject(OpenMode.ForWrite)
 
-        End Function
+        End Sub
 
         ''' <summary>
-        ''' Efface le bloc rfrence
+        ''' Efface le bloc reference
         ''' </summary>
         Public Sub Remove()
-            Call Me.EnsureOK()
+            Call Me.EnsureWritable()
             pBlkRef.Erase(True)
         End Sub
 

@@ -52,7 +52,6 @@ Public Class KeepStraightOverrule
                         transform = transform.PreMultiplyBy(cstransform)
                         MyBase.TransformBy(entity, transform)
                         pTrans.Commit()
-                        pTrans.Dispose()
                     End Using
                     ' Leaving here stops the base call below from applying the original transform
                     ' a second time.
