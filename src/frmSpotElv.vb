@@ -23,7 +23,7 @@ Public Class frmSpotElv
     'Flag to see if a change is being made by code
     Private applyingChanges As Boolean
     'Undo history
-    Private myPointSettings As New ArrayList
+    Private undoHistory As New ArrayList
     'Selection the dialog was opened with
     Private myFilteredSet As Autodesk.AutoCAD.EditorInput.SelectionSet
     'Used to fix problem with editing cell
@@ -31,7 +31,7 @@ Public Class frmSpotElv
     'Current last key
     Dim LastKey As Integer = 0
     'Precision last chosen in the dialog, which OK keeps
-    Private previousUnits As String
+    Private chosenPrecision As String
     'Precision in effect before the dialog was opened, which Cancel puts back
     Private precisionBefore As String
 
@@ -44,19 +44,19 @@ Public Class frmSpotElv
         ' written.
         If AppStartup.License.CheckLicenseOrTrial(False, 0, False) <> AppStartup.GetStatusText() Then Exit Sub
         OKClick = True
-        ' previousUnits follows every precision combo change, so this keeps the precision last
+        ' chosenPrecision follows every precision combo change, so this keeps the precision last
         ' chosen in the dialog.
-        SelectionHelpers.Precision = previousUnits
+        SelectionHelpers.Precision = chosenPrecision
 
         'Use only columns
         If chShowUnits.CheckState <> CheckState.Indeterminate Then My.Settings.ShowUnits = chShowUnits.CheckState = CheckState.Checked
         With SpreadSheet
             Dim newRow As DataGridViewRow
-            Dim myIterator As Integer = 0
+            Dim newSpotCount As Integer = 0
             Dim NewCell As DataGridViewCell
 
             Dim newFENROTORPoint As SpotElevationBlock
-            Dim markedAsDeleted As String = StringTable.GetString49()
+            Dim spotKey As String = StringTable.GetString49()
             ' The VB upper bound gives Rows.Count + 1 slots. It is trimmed below to the indx
             ' visible rows actually filled; with indx = 0 the ReDim leaves an empty array.
             Dim fenrotorPointArray(.Rows.Count) As ObjectId
@@ -66,23 +66,23 @@ Public Class frmSpotElv
             SpreadSheet.ClearSelection()
             For Each newRow In .Rows
                 If newRow.Cells(StringTable.GetString144()).Value Is Nothing Then
-                    markedAsDeleted = StringTable.GetString49()
+                    spotKey = StringTable.GetString49()
                 Else
-                    markedAsDeleted = newRow.Cells(StringTable.GetString144()).Value.ToString
+                    spotKey = newRow.Cells(StringTable.GetString144()).Value.ToString
                 End If
 
                 Try
-                    If markedAsDeleted <> StringTable.GetString49() AndAlso selStored.Contains(markedAsDeleted) Then
+                    If spotKey <> StringTable.GetString49() AndAlso selStored.Contains(spotKey) Then
                         newFENROTORPoint = DirectCast(selStored.Item(newRow.Cells(StringTable.GetString144()).Value), SpotElevationBlock)
                     Else
-                        ' Rows with no stored spot become new blocks. myIterator adds 1 for each
+                        ' Rows with no stored spot become new blocks. newSpotCount adds 1 for each
                         ' block created and subtracts 1 for each failed one, and the sign of the
                         ' total picks the message after the loop.
                         newFENROTORPoint = New SpotElevationBlock(New Point3d(0, 0, 0), 1)
                         If newFENROTORPoint.Block Is Nothing Then
-                            myIterator -= 1
+                            newSpotCount -= 1
                         Else
-                            myIterator += 1
+                            newSpotCount += 1
                         End If
                     End If
                     Try
@@ -94,7 +94,7 @@ Public Class frmSpotElv
                                 ' Only visible rows join the implied selection, but hidden rows
                                 ' are still written back.
                                 If newRow.Visible Then
-                                    fenrotorPointArray.SetValue(newFENROTORPoint.Block.ObjectId, indx)
+                                    fenrotorPointArray(indx) = newFENROTORPoint.Block.ObjectId
                                     indx += 1
                                 End If
                                 Dim newColorIndex As Integer
@@ -141,9 +141,9 @@ Public Class frmSpotElv
                     Exit For
                 End Try
             Next
-            If myIterator > 0 Then
-                ThisEditor.WriteMessage(StringTable.GetString161() & myIterator.ToString & StringTable.GetString162())
-            ElseIf myIterator < 0 Then
+            If newSpotCount > 0 Then
+                ThisEditor.WriteMessage(StringTable.GetString161() & newSpotCount.ToString & StringTable.GetString162())
+            ElseIf newSpotCount < 0 Then
                 ThisEditor.WriteMessage(StringTable.GetString163())
             End If
             If errMark Then
@@ -161,7 +161,7 @@ Public Class frmSpotElv
     End Sub
 
 
-    Private Sub frmLocDia_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSpotElv_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         cmdAct.Visible = AppStartup.License.Licensed(False, False, True) <> AppStartup.GetStatusText()
         OKClick = False
         cbPrecision.Items.Add(StringTable.GetString45())
@@ -170,7 +170,7 @@ Public Class frmSpotElv
         cbPrecision.Items.Add(StringTable.GetString48())
         precisionBefore = SelectionHelpers.Precision
         ' Setting SelectedIndex raises cbPrecision_SelectedIndexChanged, so
-        ' SelectionHelpers.Precision and previousUnits already change here, before the spot's own
+        ' SelectionHelpers.Precision and chosenPrecision already change here, before the spot's own
         ' precision is read.
         cbPrecision.SelectedIndex = 0
 
@@ -185,7 +185,7 @@ Public Class frmSpotElv
             ' the whole dialog. It must be a BlockReference, or DirectCast throws.
             Dim pnt As New SpotElevationBlock(DirectCast(myFilteredSet.GetObjectIds()(0).GetObject(OpenMode.ForRead), BlockReference))
             'Store each part and the bad data into the spreadsheet
-            previousUnits = SelectionHelpers.Precision
+            chosenPrecision = SelectionHelpers.Precision
             If pnt.Precision = StringTable.GetString49() Or pnt.Precision Like StringTable.GetString168() Then
                 cbPrecision.SelectedItem = StringTable.GetString48()
                 SelectionHelpers.Precision = StringTable.GetString49()
@@ -200,10 +200,9 @@ Public Class frmSpotElv
             selStored = New Collection()
             AddPointsToTable(myFilteredSet)
             UpdateStatus()
-            ' Column 0 is colNumber. SortCompare returns 1 when the first value is smaller, and
-            ' the grid negates results for Descending, so this lists label numbers from smallest
-            ' up.
-            SpreadSheet.Sort(SpreadSheet.Columns(0), System.ComponentModel.ListSortDirection.Descending)
+            ' SortCompare returns 1 when the first value is smaller, and the grid negates results
+            ' for Descending, so this lists label numbers from smallest up.
+            SpreadSheet.Sort(colNumber, System.ComponentModel.ListSortDirection.Descending)
         End If
         SpreadSheet.Select()
     End Sub
@@ -272,8 +271,8 @@ Public Class frmSpotElv
             If Not aCell Is NewCell AndAlso aCell.ColumnIndex = NewCell.ColumnIndex Then
                 aCell.Value = NewCell.Value
                 aCell.Tag = NewCell.Tag
-                ' Column 10 is ColorColumn; its back colour is rebuilt from the copied text.
-                If aCell.ColumnIndex = 10 Then
+                ' The colour cell's back colour is rebuilt from the copied text.
+                If aCell.ColumnIndex = ColorColumn.Index Then
                     NewCellColor(aCell)
                 End If
             End If
@@ -306,7 +305,7 @@ Public Class frmSpotElv
                     Dim newUnits As UnitsValue = ComboUnits2Units(NewCell.Value)
                     If newUnits <> NewCell.Tag Then DataGridView_UpdateValueDefault(e.RowIndex, newUnits, True)
             End Select
-            If NewCell.ColumnIndex = 10 Then
+            If NewCell.ColumnIndex = ColorColumn.Index Then
                 Color2CellColor(NewCell, colorIndex)
                 NewCellColor(NewCell, colorIndex)
                 NewCellColor(NewCell)
@@ -395,7 +394,7 @@ Public Class frmSpotElv
         CheckFiltered()
     End Sub
 
-    Private Sub DirectCopy_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FilterGroup.KeyDown, FilterNumber.KeyDown, txFilterColor.KeyDown
+    Private Sub Filter_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FilterGroup.KeyDown, FilterNumber.KeyDown, txFilterColor.KeyDown
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
             e.Handled = True
@@ -407,12 +406,12 @@ Public Class frmSpotElv
     ''' <summary>
     ''' Runs on Validated of the three filter boxes. It turns filtering on and reapplies it.
     ''' </summary>
-    Private Sub cbPrecision_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FilterGroup.Validated, FilterNumber.Validated, txFilterColor.Validated
+    Private Sub Filter_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FilterGroup.Validated, FilterNumber.Validated, txFilterColor.Validated
         chFiltered.CheckState = CheckState.Checked
         CheckFiltered()
     End Sub
 
-    Private Sub chFiltered_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Group2Box.Enter
+    Private Sub Group2Box_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Group2Box.Enter
         ' Entering the grid turns Checked into Indeterminate. CheckFiltered still filters in that
         ' state.
         If chFiltered.CheckState = CheckState.Checked Then chFiltered.CheckState = CheckState.Indeterminate
@@ -475,7 +474,7 @@ Public Class frmSpotElv
     ''' Elements the GetString172 pattern accepts are split on "-" and treated as inclusive ranges.
     ''' Any other element is a Like pattern on the number text: "1*" accepts 1, 10 and 125.
     ''' </summary>
-    Private Function number_validate(ByVal num As Integer, ByVal strNumberList As String) As Object
+    Private Function number_validate(ByVal num As Integer, ByVal strNumberList As String) As Boolean
         strNumberList = strNumberList.Trim
         Dim ReturnValue As Boolean
         If strNumberList = StringTable.GetString49() Then
@@ -507,12 +506,12 @@ Public Class frmSpotElv
         Return ReturnValue
     End Function
 
-    Private Function description_validate(ByVal strNumberList As String, ByVal text As String) As Boolean
-        strNumberList = strNumberList.Trim
-        If strNumberList = StringTable.GetString49() Then
+    Private Function description_validate(ByVal strPatternList As String, ByVal text As String) As Boolean
+        strPatternList = strPatternList.Trim
+        If strPatternList = StringTable.GetString49() Then
             Return True
         End If
-        For Each element As String In strNumberList.Split(","c)
+        For Each element As String In strPatternList.Split(","c)
             element = element.Trim
             If element = StringTable.GetString49() Then
                 Return True
@@ -534,7 +533,7 @@ Public Class frmSpotElv
             SelectionHelpers.Precision = cbPrecision.SelectedItem
         End If
 
-        previousUnits = SelectionHelpers.Precision
+        chosenPrecision = SelectionHelpers.Precision
         'Reload the screen with the new precision
         applyingChanges = True
         With SpreadSheet
@@ -630,7 +629,7 @@ Public Class frmSpotElv
     ''' </summary>
     Private Sub NewUndo()
         Dim row As DataGridViewRow
-        Dim myNewSelectedSet As New ArrayList
+        Dim snapshot As New ArrayList
         Dim rowplaceHolder As New ArrayList
         With SpreadSheet
             For Each row In .Rows
@@ -648,10 +647,10 @@ Public Class frmSpotElv
                 rowplaceHolder.Add(row.Cells(StringTable.GetString152()).Value)
                 rowplaceHolder.Add(row.Cells(StringTable.GetString150()).Value)
                 rowplaceHolder.Add(row.Cells(StringTable.GetString155()).Tag)
-                myNewSelectedSet.Add(rowplaceHolder)
+                snapshot.Add(rowplaceHolder)
             Next
         End With
-        myPointSettings.Add(myNewSelectedSet)
+        undoHistory.Add(snapshot)
     End Sub
 
     Private Sub DataGridView_UpdateValueDefault(ByVal RowIndex As Integer, ByVal newUnits As UnitsValue, Optional ByVal ChangeValue As Boolean = False)
@@ -691,12 +690,12 @@ Public Class frmSpotElv
     End Sub
 
     Private Sub Undo()
-        Dim rowArray As New ArrayList
-        Dim rowItem As New ArrayList
+        Dim rowArray As ArrayList
+        Dim rowItem As ArrayList
         applyingChanges = True
         Dim colorindex As Integer
-        If myPointSettings.Count > 0 Then
-            rowArray = myPointSettings(myPointSettings.Count - 1)
+        If undoHistory.Count > 0 Then
+            rowArray = undoHistory(undoHistory.Count - 1)
             ' Rows are rebuilt from the last snapshot in its saved order and formatted with the
             ' current precision. An empty history only resets the filter state and status.
             SpreadSheet.Rows.Clear()
@@ -731,7 +730,7 @@ Public Class frmSpotElv
                 End With
             Next
             ' Each Undo removes one snapshot; the history is otherwise unbounded.
-            myPointSettings.RemoveAt(myPointSettings.Count - 1)
+            undoHistory.RemoveAt(undoHistory.Count - 1)
         End If
 
         chFiltered.CheckState = System.Windows.Forms.CheckState.Indeterminate
@@ -922,7 +921,7 @@ Public Class frmSpotElv
     Private Sub CellContextMenu_Opening(ByVal sender As System.Object, _
        ByVal e As System.ComponentModel.CancelEventArgs) Handles mnuPopUp.Opening
         mnuCopy.Enabled = SpreadSheet.Rows.Count > 0
-        mnuUndo.Enabled = (myPointSettings.Count > 0)
+        mnuUndo.Enabled = (undoHistory.Count > 0)
         mnuZoom.Enabled = (SpreadSheet.SelectedCells.Count > 0)
     End Sub
     Private Sub EditColor()
@@ -948,7 +947,7 @@ Public Class frmSpotElv
         End If
     End Sub
     'This is to get around a problem in the DataGridView
-    Private Sub Spreadsheet_PreformCellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles SpreadSheet.CellBeginEdit
+    Private Sub Spreadsheet_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles SpreadSheet.CellBeginEdit
         ' Snapshot before every edit, even one later cancelled.
         NewUndo()
         MyBase.CancelButton = Nothing
@@ -977,7 +976,6 @@ Public Class frmSpotElv
 
     Private Sub NewCellColor(ByVal NewCell As DataGridViewCell)
         Dim newColorIndex As Integer = Val(NewCell.Value)
-        newColorIndex = Val(NewCell.Value)
         ' Text that Val reads as 0 or 256 is shaded with index 7.
         If newColorIndex = 0 Then
             newColorIndex = 7
