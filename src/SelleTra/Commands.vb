@@ -173,7 +173,7 @@ Public Class Commands
                     lastunit = strres.StringResult.Trim
                 End If
                 tr = NewTrans(Nothing)
-                Using trans1 = tr
+                Using tr
                     SelectionHelpers.Drawing = New AcadDrawing(ThisDatabase(), tr)
                     'get UCS before inserting
                     Dim matr As Matrix3d = ThisEditor.CurrentUserCoordinateSystem
